@@ -1,0 +1,57 @@
+Imports iTextSharp.text
+Imports iTextSharp.text.pdf
+Imports System.IO
+
+Module modPDF
+
+    Public Sub AddBookmark(ByRef oPdfDoc As Document, _
+                                  ByVal sFromFilePath As String)
+        Dim oChapter As New Chapter("", 0)
+        oChapter.NumberDepth = 0
+        Dim oFileInfo As New FileInfo(sFromFilePath)
+
+        oChapter.BookmarkTitle = oFileInfo.Name
+        oPdfDoc.Add(oChapter)
+    End Sub
+
+    Public Sub AddPdf(ByVal sInFilePath As String, _
+                      ByRef oPdfDoc As Document, _
+                      ByRef oPdfWriter As PdfWriter)
+
+        Call AddBookmark(oPdfDoc, sInFilePath)
+
+
+        Dim oPdfContentByte As PdfContentByte = oPdfWriter.DirectContent
+
+        Dim oInPdfReader As New PdfReader(sInFilePath)
+
+        Dim iNumOfPages As Int32 = oInPdfReader.NumberOfPages
+
+        Dim iCurPageNum As Integer = 0
+        While (iCurPageNum < iNumOfPages)
+
+            iCurPageNum = iCurPageNum + 1
+            Dim iRotation As Integer = oInPdfReader.GetPageRotation(iCurPageNum)
+
+            Dim oPdfImportedPage As PdfImportedPage = oPdfWriter.GetImportedPage(oInPdfReader, iCurPageNum)
+
+            If oPdfImportedPage.Width <= oPdfImportedPage.Height Then
+                oPdfDoc.SetPageSize(PageSize.LETTER)
+            Else
+                oPdfDoc.SetPageSize(PageSize.LETTER.Rotate())
+            End If
+            oPdfDoc.NewPage()
+
+            Dim rotateRatio As Single = oPdfDoc.PageSize.Width / oInPdfReader.GetPageSize(iCurPageNum).Width
+            Dim rotateRatioX As Single = oPdfDoc.PageSize.Height / oInPdfReader.GetPageSize(iCurPageNum).Height
+
+            Dim ratio As Single = Math.Min(rotateRatio, rotateRatioX)
+
+            Dim translateX As Single = (oPdfDoc.PageSize.Width - (oPdfImportedPage.Width * ratio)) / 2
+            Dim translateY As Single = (oPdfDoc.PageSize.Height - (oPdfImportedPage.Height * ratio)) / 2
+            oPdfContentByte.AddTemplate(oPdfImportedPage, ratio, 0, 0, ratio, translateX, translateY)
+
+        End While
+    End Sub
+
+End Module
