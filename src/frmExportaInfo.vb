@@ -38,13 +38,13 @@ Public Class frmExportaInfo
 
                 llen = Len(strName)
 
-                ' Scan backwards for the last "\" so sRuta keeps only the folder, trailing
+                ' Scan backwards for the last "\" or "/" so sRuta keeps only the folder, trailing
                 ' backslash included: "C:\Exp\x.axs" gives "C:\Exp\". The typed file name itself
                 ' is not used for output.
                 For i = llen To 0 Step -1
                     If i > 0 Then
                         sRuta = Mid(strName, i, 1)
-                        If sRuta = "\" Then
+                        If sRuta = "\" Or sRuta = "/" Then
                             sRuta = Mid(strName, 1, i)
                             Exit For
                         End If

@@ -28,13 +28,13 @@ Public Class frmImportaInfo
                     sFile = openFileDialog1.FileName
                     If sFile <> "" Then
                         lon = Len(sFile)
-                        ' Scans backwards for the last "\" so that sDir keeps the folder with its
+                        ' Scans backwards for the last "\" or "/" so that sDir keeps the folder with its
                         ' trailing separator. For example, "C:\Datos\a.axs" gives "C:\Datos\", and
                         ' "*.axs" is then appended directly.
                         For i = lon To 0 Step -1
                             If i > 0 Then
                                 sDir = Mid(sFile, i, 1)
-                                If sDir = "\" Then
+                                If sDir = "\" Or sDir = "/" Then
                                     sDir = Mid(sFile, 1, i)
                                     Exit For
                                 End If
@@ -75,6 +75,12 @@ Public Class frmImportaInfo
         Call objFunciones.InicializaForm(Me, "")
     End Sub
     
+    Private Sub ImportarInformes()
+        For Each sFichero As String In lstFiles.CheckedItems
+            Importar(sDir & sFichero)
+        Next
+    End Sub
+
     Private Sub nbImportar_ElementClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.Navigation.NavElementEventArgs) Handles nbImportar.ElementClick
         ImportarInformes()
     End Sub
