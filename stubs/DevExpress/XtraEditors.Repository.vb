@@ -366,7 +366,7 @@ Namespace XtraEditors.Repository
 
         Public Property PopupView As XtraGrid.Views.Grid.GridView
             Get
-                If mVista Is Nothing Then PopupView = New XtraGrid.Views.Grid.GridView
+                If mVista Is Nothing Then Me.PopupView = New XtraGrid.Views.Grid.GridView
                 Return mVista
             End Get
             Set(value As XtraGrid.Views.Grid.GridView)

@@ -42,8 +42,21 @@ Namespace XtraEditors
         Public Property FormBorderEffect As FormBorderEffect
         Public ReadOnly Property Appearance As New Utils.AppearanceObject
 
+        Private bActivado As Boolean
+
         Public Sub New()
             AddHandler Appearance.Changed, Sub(s, e) If Appearance.Options.UseBackColor Then BackColor = Appearance.BackColor
+        End Sub
+
+        Protected Overrides Sub OnActivated(ByVal e As EventArgs)
+            bActivado = True
+            MyBase.OnActivated(e)
+        End Sub
+
+        ''' <summary>Sin gestor de ventanas (Xvfb) nadie activa el formulario mostrado: se activa aquí.</summary>
+        Protected Overrides Sub OnShown(ByVal e As EventArgs)
+            MyBase.OnShown(e)
+            BeginInvoke(New MethodInvoker(Sub() If Not bActivado AndAlso Not IsDisposed Then OnActivated(EventArgs.Empty)))
         End Sub
     End Class
 
@@ -522,6 +535,7 @@ Namespace XtraEditors
 
         Public Sub New()
             IntegralHeight = False
+            BackColor = SystemColors.Window
         End Sub
 
         Public ReadOnly Property ItemCount As Integer
@@ -581,6 +595,7 @@ Namespace XtraEditors
 
         Public Sub New()
             IntegralHeight = False
+            BackColor = SystemColors.Window
         End Sub
 
         Public Shadows Property BorderStyle As XtraEditors.Controls.BorderStyles
@@ -813,6 +828,33 @@ Namespace XtraEditors
                 AddHandler grid.FilaPulsada, AddressOf Elegir
             End Sub
 
+            ''' <summary>Un clic fuera del desplegable lo cierra (también sin gestor de ventanas).</summary>
+            Private Class FiltroClics
+                Implements IMessageFilter
+
+                Private ReadOnly frm As frmDesplegable
+
+                Public Sub New(ByVal frm As frmDesplegable)
+                    Me.frm = frm
+                End Sub
+
+                Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                    If m.Msg <> &H201 AndAlso m.Msg <> &H204 AndAlso m.Msg <> &HA1 Then Return False
+                    Dim ctl As Control = Control.FromHandle(m.HWnd)
+                    If ctl Is Nothing OrElse ctl.FindForm() Is frm OrElse frm.objEditor.Contains(ctl) OrElse frm.bEligiendo Then Return False
+                    frm.BeginInvoke(New MethodInvoker(AddressOf frm.objEditor.ClosePopup))
+                    Return False
+                End Function
+            End Class
+
+            Private objFiltro As FiltroClics
+
+            Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+                MyBase.OnLoad(e)
+                objFiltro = New FiltroClics(Me)
+                Application.AddMessageFilter(objFiltro)
+            End Sub
+
             Private Sub Elegir(ByVal h As Integer)
                 bEligiendo = True
                 Try
@@ -850,6 +892,7 @@ Namespace XtraEditors
             End Sub
 
             Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+                If objFiltro IsNot Nothing Then Application.RemoveMessageFilter(objFiltro)
                 vista.FindFilterText = ""
                 MyBase.OnFormClosed(e)
             End Sub

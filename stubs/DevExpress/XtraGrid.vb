@@ -19,7 +19,6 @@ Namespace XtraGrid
         Private bCargando As Boolean
         Private bPendiente As Boolean
         Private bAvisadoCambiando As Boolean
-        Private mnCambiosCasilla As Integer
 
         ''' <summary>Solo lectura aunque la vista sea editable (la rejilla de un desplegable).</summary>
         Friend bSoloLectura As Boolean
@@ -215,7 +214,7 @@ Namespace XtraGrid
                     Next
                     Dim nDatos As Integer = dgv.Rows.Add(arValores)
                     For i As Integer = 0 To lstCols.Count - 1
-                        If Not (bEditable AndAlso lstCols(i).OptionsColumn.AllowEdit) Then dgv.Rows(nDatos).Cells(i).ReadOnly = True
+                        If Not (bEditable AndAlso lstCols(i).OptionsColumn.AllowEdit) OrElse EsCasilla(lstCols(i)) Then dgv.Rows(nDatos).Cells(i).ReadOnly = True
                     Next
                     lstMapa.Add(h)
                 Next
@@ -267,17 +266,21 @@ Namespace XtraGrid
         Private Sub dgv_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellClick
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
             Dim h As Integer = HandleDeFila(e.RowIndex)
-            If h >= 0 Then RaiseEvent FilaPulsada(h)
+            If h >= 0 Then BeginInvoke(New MethodInvoker(Sub() RaiseEvent FilaPulsada(h)))
             Dim celda As DataGridViewCell = dgv.Rows(e.RowIndex).Cells(e.ColumnIndex)
-            If celda.ReadOnly OrElse h < 0 Then Return
+            If h < 0 Then Return
             If TypeOf celda Is DataGridViewCheckBoxCell Then
-                ' Un clic en cualquier parte de la casilla la cambia (si no la cambió ya el DataGridView).
-                Dim nCambios As Integer = mnCambiosCasilla
-                BeginInvoke(New MethodInvoker(Sub() If mnCambiosCasilla = nCambios AndAlso Not celda.ReadOnly AndAlso celda.DataGridView Is dgv Then ConmutarCasilla(celda)))
-            ElseIf Not dgv.IsCurrentCellInEditMode AndAlso dgv.CurrentCell Is celda Then
+                ' La casilla la cambia la rejilla (no el DataGridView): un clic en cualquier parte de la celda.
+                If CasillaEditable(celda) Then BeginInvoke(New MethodInvoker(Sub() If celda.DataGridView Is dgv Then ConmutarCasilla(celda)))
+            ElseIf Not celda.ReadOnly AndAlso Not dgv.IsCurrentCellInEditMode AndAlso dgv.CurrentCell Is celda Then
                 dgv.BeginEdit(True)
             End If
         End Sub
+
+        Private Function CasillaEditable(ByVal celda As DataGridViewCell) As Boolean
+            Dim col As XtraGrid.Columns.GridColumn = DirectCast(celda.OwningColumn.Tag, XtraGrid.Columns.GridColumn)
+            Return HandleDeFila(celda.RowIndex) >= 0 AndAlso Not bSoloLectura AndAlso VistaRejilla().OptionsBehavior.Editable AndAlso col.OptionsColumn.AllowEdit
+        End Function
 
         Private Sub ConmutarCasilla(ByVal celda As DataGridViewCell)
             Dim h As Integer = HandleDeFila(celda.RowIndex)
@@ -286,17 +289,6 @@ Namespace XtraGrid
             VistaRejilla().AvisarCambiando(h, DirectCast(celda.OwningColumn.Tag, XtraGrid.Columns.GridColumn), bNuevo)
             bAvisadoCambiando = True
             celda.Value = bNuevo
-        End Sub
-
-        Private Sub dgv_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgv.CurrentCellDirtyStateChanged
-            If bCargando OrElse Not dgv.IsCurrentCellDirty OrElse Not TypeOf dgv.CurrentCell Is DataGridViewCheckBoxCell Then Return
-            Dim h As Integer = HandleDeFila(dgv.CurrentCell.RowIndex)
-            If h < 0 Then Return
-            Dim col As XtraGrid.Columns.GridColumn = DirectCast(dgv.Columns(dgv.CurrentCell.ColumnIndex).Tag, XtraGrid.Columns.GridColumn)
-            bAvisadoCambiando = True
-            mnCambiosCasilla += 1
-            VistaRejilla().AvisarCambiando(h, col, CBool(dgv.CurrentCell.EditedFormattedValue))
-            dgv.CommitEdit(DataGridViewDataErrorContexts.Commit)
         End Sub
 
         Private Sub dgv_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellValueChanged
@@ -308,7 +300,6 @@ Namespace XtraGrid
                 col.sFiltro = Convert.ToString(oValor)
                 VistaRejilla().RefreshData()
             ElseIf h >= 0 Then
-                If TypeOf dgv.Rows(e.RowIndex).Cells(e.ColumnIndex) Is DataGridViewCheckBoxCell Then mnCambiosCasilla += 1
                 If Not bAvisadoCambiando Then VistaRejilla().AvisarCambiando(h, col, oValor)
                 bAvisadoCambiando = False
                 VistaRejilla().SetRowCellValue(h, col.FieldName, oValor)
@@ -325,11 +316,17 @@ Namespace XtraGrid
         End Sub
 
         Private Sub dgv_KeyDown(sender As Object, e As KeyEventArgs) Handles dgv.KeyDown
-            If VistaRejilla() IsNot Nothing Then VistaRejilla().LanzarKeyDown(e)
+            If VistaRejilla() Is Nothing Then Return
+            VistaRejilla().LanzarKeyDown(e)
+            If Not e.Handled AndAlso e.KeyCode = Keys.Space AndAlso TypeOf dgv.CurrentCell Is DataGridViewCheckBoxCell AndAlso CasillaEditable(dgv.CurrentCell) Then
+                ConmutarCasilla(dgv.CurrentCell)
+                e.Handled = True
+            End If
         End Sub
 
         Private Sub dgv_DoubleClick(sender As Object, e As EventArgs) Handles dgv.DoubleClick
-            If VistaRejilla() IsNot Nothing Then VistaRejilla().LanzarDoubleClick(e)
+            ' Después de que el DataGridView acabe con el clic: el manejador puede cerrar el formulario.
+            If VistaRejilla() IsNot Nothing Then BeginInvoke(New MethodInvoker(Sub() If VistaRejilla() IsNot Nothing Then VistaRejilla().LanzarDoubleClick(e)))
         End Sub
 
         Private Sub dgv_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgv.CellFormatting
