@@ -70,7 +70,7 @@ Public Class frmEnviarEmail
         Dim sCodDoc As String
         sCodDoc = objInformes.struDatosEnvioEmail.sNumDoc.Trim.Replace(Environment.NewLine, "").Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
         Dim sCliPro2 As String
-        sCliPro2 = sCliPro.Trim.Replace(Environment.NewLine, "").Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
+        sCliPro2 = sCliPro.TrimEnd.Replace(Environment.NewLine, "").Replace(vbCrLf, "").Replace(vbLf, "").Replace(vbCr, "")
 
         ' Example: RutaPDF "D:\Pdf", sTablaDoc "FacClientes", sNumDoc "F-0012" and client
         ' "ClienteX" give "D:\Pdf\Fac. F-0012 - ClienteX.pdf". Line breaks are stripped from every

@@ -62,7 +62,7 @@ Public Class frmExportaInfo
                     strName = BandedGridView1.GetRowCellValue(x, "sNombreReport")
                     ' Each ticked layout gets its own file named after the report, e.g. "Ventas"
                     ' becomes "C:\Exp\Ventas.axs", overwriting any file already there.
-                    Exportar(strName, sRuta & strName & ".axs")
+                    Exportar(strName, sRuta & Replace(strName, "/", " ") & ".axs") 'Anti fallo por barra en el nombre del fichero sino dara error.
                 End If
             Next x
             objMsgBoxVoz.Show("La exportación se ha hecho correctamente.", False, False, False, "", "")

@@ -143,6 +143,7 @@ Module modImpExp
 
         Catch ex As Exception
             objMsgBoxVoz.Show("El archivo " & Trim(sFile) & " a generado este Error:" & ex.Message, False, False, False, "", "")
+            FileClose(1)
         End Try
     End Sub
 
@@ -205,7 +206,6 @@ Module modImpExp
             REM FASE DEFINITIVA GRABACION EN EL FICHERO.
             REM
             Dim sCadena As String = sNomTabla
-            sNombreArchivo = Replace(sNombreArchivo, "/", " ") 'Anti fallo por barra en el nombre del fichero sino dara error.
             Dim sFileMod As String = Replace(sNombreArchivo, ".axs", ".rep")
 
             REM 1.-Agrega o modifica el fichero rep que sera el que se tratara en la importación.
