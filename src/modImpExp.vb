@@ -114,7 +114,7 @@ Module modImpExp
                 Dim sTodoEntero As String = leer.ReadToEnd()
 
                 REM A efecto SQL hay que desdoblar Las comillas simplones
-                Datos = Datos & ",'" & TextoSql(Trim(sTodoEntero)) & "'"
+                Datos = Datos & ",'" & TextoSql(sTodoEntero.Trim()) & "'"
             End Using
 
             REM hay un campo Grupo y no sabemos si se usará.

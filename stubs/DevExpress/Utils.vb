@@ -152,6 +152,77 @@ Namespace Utils
         End Function
     End Class
 
+    ''' <summary>Lo que avisa cuando cambia algo que se ve (elementos de barra).</summary>
+    Friend Interface IAvisador
+        Event Cambiado As EventHandler
+    End Interface
+
+    ''' <summary>
+    ''' Lista de botones, elementos, páginas o bandas: avisa (Cambiado) al añadir, al vaciarse y
+    ''' cuando cambia uno de sus elementos que avisa.
+    ''' </summary>
+    Public Class ColeccionAvisada(Of T)
+        Inherits System.Collections.ObjectModel.Collection(Of T)
+
+        Friend Event Cambiado As EventHandler
+
+        Public Sub AddRange(ByVal elementos As T())
+            For Each elemento As T In elementos
+                Add(elemento)
+            Next
+        End Sub
+
+        Private Sub Avisar()
+            RaiseEvent Cambiado(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            Dim avisador As IAvisador = TryCast(item, IAvisador)
+            If avisador IsNot Nothing Then AddHandler avisador.Cambiado, Sub(s, e) Avisar()
+            Avisar()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            Avisar()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Una acción que rehace lo que muestra un control, una sola vez cuando el bucle de mensajes
+    ''' quede libre (o al crearse su ventana) por muchos cambios que se pidan antes.
+    ''' </summary>
+    Friend Class RefrescoAplazado
+        Private ReadOnly ctl As Control
+        Private ReadOnly accion As Action
+        Private bPendiente As Boolean
+
+        Public Sub New(ByVal ctl As Control, ByVal accion As Action)
+            Me.ctl = ctl
+            Me.accion = accion
+            AddHandler ctl.HandleCreated, Sub(s, e) If bPendiente Then ctl.BeginInvoke(New MethodInvoker(AddressOf Ejecutar))
+        End Sub
+
+        Public ReadOnly Property Pendiente As Boolean
+            Get
+                Return bPendiente
+            End Get
+        End Property
+
+        Public Sub Programar()
+            If bPendiente OrElse ctl.IsDisposed Then Return
+            bPendiente = True
+            If ctl.IsHandleCreated Then ctl.BeginInvoke(New MethodInvoker(AddressOf Ejecutar))
+        End Sub
+
+        Private Sub Ejecutar()
+            If Not bPendiente Then Return
+            bPendiente = False
+            If Not ctl.IsDisposed Then accion()
+        End Sub
+    End Class
+
 End Namespace
 
 Namespace Utils.Svg

@@ -5,6 +5,42 @@
 
 Namespace XtraBars
 
+    ''' <summary>Base de páginas, grupos y elementos: avisa (Cambiado) de lo que cambia lo que se ve.</summary>
+    Public MustInherit Class ElementoBarra
+        Inherits System.ComponentModel.Component
+        Implements Utils.IAvisador
+
+        Private mbVisible As Boolean = True
+        Private mbActivo As Boolean = True
+
+        Public Property Name As String = ""
+        Friend Event Cambiado As EventHandler Implements Utils.IAvisador.Cambiado
+
+        Protected Sub Avisar()
+            RaiseEvent Cambiado(Me, EventArgs.Empty)
+        End Sub
+
+        Public Property Visible As Boolean
+            Get
+                Return mbVisible
+            End Get
+            Set(value As Boolean)
+                mbVisible = value
+                Avisar()
+            End Set
+        End Property
+
+        Public Property Enabled As Boolean
+            Get
+                Return mbActivo
+            End Get
+            Set(value As Boolean)
+                mbActivo = value
+                Avisar()
+            End Set
+        End Property
+    End Class
+
     Public Class ItemClickEventArgs
         Inherits EventArgs
 
@@ -19,41 +55,15 @@ Namespace XtraBars
 
     ''' <summary>Elemento de barra; Ribbon es la cinta a la que se añadió (RibbonControl.Items).</summary>
     Public Class BarItem
-        Inherits System.ComponentModel.Component
+        Inherits ElementoBarra
 
-        Private msTitulo As String = ""
-        Private mbActivo As Boolean = True
-
-        Public Property Name As String = ""
         Public Property Ribbon As Ribbon.RibbonControl
-        Public ReadOnly Property ImageOptions As New Utils.ImageOptions
-
+        Public Property Caption As String = ""
         Public Event ItemClick As ItemClickEventHandler
-        Friend Event Cambiado As EventHandler
-
-        Public Property Caption As String
-            Get
-                Return msTitulo
-            End Get
-            Set(value As String)
-                msTitulo = If(value, "")
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Enabled As Boolean
-            Get
-                Return mbActivo
-            End Get
-            Set(value As Boolean)
-                mbActivo = value
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
 
         ''' <summary>Lo que hace pulsar el elemento: lanza ItemClick.</summary>
         Public Sub PerformClick()
-            If mbActivo Then RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me))
+            If Enabled Then RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me))
         End Sub
     End Class
 
@@ -85,155 +95,29 @@ Namespace XtraBars
         End Property
     End Class
 
-    Public Class BarItemLink
-        Public ReadOnly Property Item As BarItem
-
-        Friend Sub New(ByVal item As BarItem)
-            Me.Item = item
-        End Sub
-    End Class
-
-    Public Class BarItemLinkCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BarItemLink)
-
-        Friend Event Cambiado As EventHandler
-
-        Public Overloads Function Add(ByVal item As BarItem) As BarItemLink
-            Dim enlace As New BarItemLink(item)
-            MyBase.Add(enlace)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-            Return enlace
-        End Function
-    End Class
-
 End Namespace
 
 Namespace XtraBars.Ribbon
 
     Public Class RibbonPageGroup
-        Inherits System.ComponentModel.Component
+        Inherits ElementoBarra
 
-        Private msTexto As String = ""
-        Private mbVisible As Boolean = True
-        Friend Event Cambiado As EventHandler
-
-        Public Property Name As String = ""
-        Public ReadOnly Property ItemLinks As New BarItemLinkCollection
+        Public Property Text As String = ""
+        Public ReadOnly Property ItemLinks As New Utils.ColeccionAvisada(Of BarItem)
 
         Public Sub New()
-            AddHandler ItemLinks.Cambiado, Sub(s, e) RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Public Property Text As String
-            Get
-                Return msTexto
-            End Get
-            Set(value As String)
-                msTexto = If(value, "")
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return mbVisible
-            End Get
-            Set(value As Boolean)
-                mbVisible = value
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-    End Class
-
-    Public Class RibbonPageGroupCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RibbonPageGroup)
-
-        Friend Event Cambiado As EventHandler
-
-        Public Sub AddRange(ByVal grupos As RibbonPageGroup())
-            For Each grupo As RibbonPageGroup In grupos
-                Add(grupo)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As RibbonPageGroup)
-            MyBase.InsertItem(index, item)
-            AddHandler item.Cambiado, Sub(s, e) RaiseEvent Cambiado(Me, EventArgs.Empty)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
+            AddHandler ItemLinks.Cambiado, Sub(s, e) Avisar()
         End Sub
     End Class
 
     Public Class RibbonPage
-        Inherits System.ComponentModel.Component
+        Inherits ElementoBarra
 
-        Private msTexto As String = ""
-        Private mbVisible As Boolean = True
-        Friend Event Cambiado As EventHandler
-
-        Public Property Name As String = ""
-        Public ReadOnly Property Groups As New RibbonPageGroupCollection
+        Public Property Text As String = ""
+        Public ReadOnly Property Groups As New Utils.ColeccionAvisada(Of RibbonPageGroup)
 
         Public Sub New()
-            AddHandler Groups.Cambiado, Sub(s, e) RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Public Property Text As String
-            Get
-                Return msTexto
-            End Get
-            Set(value As String)
-                msTexto = If(value, "")
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return mbVisible
-            End Get
-            Set(value As Boolean)
-                mbVisible = value
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-    End Class
-
-    Public Class RibbonPageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RibbonPage)
-
-        Friend Event Cambiado As EventHandler
-
-        Public Sub AddRange(ByVal paginas As RibbonPage())
-            For Each pagina As RibbonPage In paginas
-                Add(pagina)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As RibbonPage)
-            MyBase.InsertItem(index, item)
-            AddHandler item.Cambiado, Sub(s, e) RaiseEvent Cambiado(Me, EventArgs.Empty)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-    End Class
-
-    Public Class BarItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BarItem)
-
-        Private ReadOnly objCinta As RibbonControl
-
-        Friend Sub New(ByVal cinta As RibbonControl)
-            objCinta = cinta
-        End Sub
-
-        Public Sub AddRange(ByVal elementos As BarItem())
-            For Each elemento As BarItem In elementos
-                Add(elemento)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As BarItem)
-            MyBase.InsertItem(index, item)
-            item.Ribbon = objCinta
+            AddHandler Groups.Cambiado, Sub(s, e) Avisar()
         End Sub
     End Class
 
@@ -249,21 +133,23 @@ Namespace XtraBars.Ribbon
         Private ReadOnly pnlGrupos As FlowLayoutPanel
         Private ReadOnly dicControles As New Dictionary(Of BarItem, Control)
         Private mPagina As RibbonPage
-        Private bPendiente As Boolean
+        Private ReadOnly objRefresco As Utils.RefrescoAplazado
 
-        Public ReadOnly Property Items As BarItemCollection
-        Public ReadOnly Property Pages As New RibbonPageCollection
+        Public ReadOnly Property Items As New Utils.ColeccionAvisada(Of BarItem)
+        Public ReadOnly Property Pages As New Utils.ColeccionAvisada(Of RibbonPage)
         Public Property StatusBar As RibbonStatusBar
 
         Public Sub New()
-            Items = New BarItemCollection(Me)
             pnlPestañas = New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 26, .WrapContents = False, .BackColor = SystemColors.ControlLight}
             pnlGrupos = New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .BackColor = SystemColors.Control}
             Controls.Add(pnlGrupos)
             Controls.Add(pnlPestañas)
             Dock = DockStyle.Top
             Height = 124
-            AddHandler Pages.Cambiado, Sub(s, e) ProgramarConstruccion()
+            objRefresco = New Utils.RefrescoAplazado(Me, AddressOf Construir)
+            objRefresco.Programar()
+            AddHandler Pages.Cambiado, Sub(s, e) objRefresco.Programar()
+            AddHandler Items.Cambiado, Sub(s, e) Items.ToList().ForEach(Sub(i) i.Ribbon = Me)
         End Sub
 
         Public Property SelectedPage As RibbonPage
@@ -273,25 +159,12 @@ Namespace XtraBars.Ribbon
             End Get
             Set(value As RibbonPage)
                 mPagina = value
-                ProgramarConstruccion()
+                objRefresco.Programar()
             End Set
         End Property
 
-        Private Sub ProgramarConstruccion()
-            If bPendiente OrElse IsDisposed Then Return
-            bPendiente = True
-            If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Construir))
-        End Sub
-
-        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
-            MyBase.OnHandleCreated(e)
-            Construir()
-        End Sub
-
         ''' <summary>Rehace pestañas y grupos.</summary>
         Private Sub Construir()
-            bPendiente = False
-            If IsDisposed Then Return
             For Each ctl As Control In dicControles.Values
                 ctl.Dispose()
             Next
@@ -319,8 +192,8 @@ Namespace XtraBars.Ribbon
             Dim lblGrupo As New Label With {.Text = grupo.Text, .Dock = DockStyle.Bottom, .Height = 18, .TextAlign = ContentAlignment.MiddleCenter, .ForeColor = Color.DimGray}
             pnlGrupo.Controls.Add(lblGrupo)
             Dim x As Integer = 4
-            For Each enlace As BarItemLink In grupo.ItemLinks
-                Dim ctl As Control = CrearControl(enlace.Item)
+            For Each item As BarItem In grupo.ItemLinks
+                Dim ctl As Control = CrearControl(item)
                 ctl.Location = New Point(x, 6)
                 pnlGrupo.Controls.Add(ctl)
                 x += ctl.Width + 4
@@ -377,7 +250,7 @@ Namespace XtraBars.Ribbon
         End Sub
 
         Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
-            ProgramarConstruccion()
+            objRefresco.Programar()
         End Sub
     End Class
 
@@ -419,13 +292,9 @@ Namespace XtraBars.Navigation
 
     ''' <summary>Elemento del panel de navegación: un botón con su título.</summary>
     Public Class NavElement
-        Inherits System.ComponentModel.Component
+        Inherits ElementoBarra
 
-        Private msTitulo As String = ""
-        Private mbActivo As Boolean = True
-        Private mbVisible As Boolean = True
-
-        Public Property Name As String = ""
+        Public Property Caption As String = ""
         Public Property Alignment As NavButtonAlignment
         Public Property Padding As Padding
         Public ReadOnly Property ImageOptions As New Utils.ImageOptions
@@ -433,42 +302,10 @@ Namespace XtraBars.Navigation
         Public ReadOnly Property AppearanceHovered As New Utils.AppearanceObject
         Public ReadOnly Property AppearanceSelected As New Utils.AppearanceObject
         Public ReadOnly Property AppearanceDisabled As New Utils.AppearanceObject
-
         Public Event ElementClick As NavElementClickEventHandler
-        Friend Event Cambiado As EventHandler
-
-        Public Property Caption As String
-            Get
-                Return msTitulo
-            End Get
-            Set(value As String)
-                msTitulo = If(value, "")
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Enabled As Boolean
-            Get
-                Return mbActivo
-            End Get
-            Set(value As Boolean)
-                mbActivo = value
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Public Property Visible As Boolean
-            Get
-                Return mbVisible
-            End Get
-            Set(value As Boolean)
-                mbVisible = value
-                RaiseEvent Cambiado(Me, EventArgs.Empty)
-            End Set
-        End Property
 
         Friend Sub LanzarClick()
-            If mbActivo AndAlso mbVisible Then RaiseEvent ElementClick(Me, New NavElementEventArgs(Me))
+            If Enabled AndAlso Visible Then RaiseEvent ElementClick(Me, New NavElementEventArgs(Me))
         End Sub
     End Class
 
@@ -490,18 +327,6 @@ Namespace XtraBars.Navigation
         Public ReadOnly Property Tile As New TileNavTile
     End Class
 
-    Public Class NavElementCollection
-        Inherits System.Collections.ObjectModel.Collection(Of NavElement)
-
-        Friend Event Cambiado As EventHandler
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As NavElement)
-            MyBase.InsertItem(index, item)
-            AddHandler item.Cambiado, Sub(s, e) RaiseEvent Cambiado(Me, EventArgs.Empty)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-    End Class
-
     ''' <summary>
     ''' Barra de navegación: cada NavButton visible es un botón (Near a la izquierda, Far/Right a
     ''' la derecha); un botón sin título es un hueco de Padding.Left. Pulsarlo lanza su ElementClick.
@@ -512,7 +337,7 @@ Namespace XtraBars.Navigation
 
         Private ReadOnly lstBotones As New List(Of Button)
 
-        Public ReadOnly Property Buttons As New NavElementCollection
+        Public ReadOnly Property Buttons As New Utils.ColeccionAvisada(Of NavElement)
         Public ReadOnly Property DefaultCategory As New TileNavCategory
         Public Property ButtonPadding As Padding
 

@@ -97,33 +97,6 @@ Namespace XtraEditors.Controls
         End Function
     End Class
 
-    Public Class EditorButtonCollection
-        Inherits System.Collections.ObjectModel.Collection(Of EditorButton)
-
-        Public Event Cambiado As EventHandler
-
-        Public Sub AddRange(ByVal botones As EditorButton())
-            For Each boton As EditorButton In botones
-                Add(boton)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As EditorButton)
-            MyBase.InsertItem(index, item)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-    End Class
-
     Public Class ButtonPressedEventArgs
         Inherits EventArgs
 
@@ -174,25 +147,12 @@ Namespace XtraEditors.Repository
     End Class
 
     Public Class AdvancedModeOptions
-        Friend objDueño As RepositoryItem
-        Private msEtiqueta As String = ""
-
-        Public Property Label As String
-            Get
-                Return msEtiqueta
-            End Get
-            Set(value As String)
-                msEtiqueta = value
-                If objDueño IsNot Nothing Then objDueño.AvisarCambio()
-            End Set
-        End Property
+        Public Property Label As String = ""
     End Class
 
     ''' <summary>Ajustes comunes de un editor; avisa a su editor de los que cambian lo que se ve.</summary>
     Public Class RepositoryItem
         Implements System.ComponentModel.ISupportInitialize
-
-        Private mUsarAvanzado As Utils.DefaultBoolean = Utils.DefaultBoolean.Default
 
         Public Property Name As String = ""
         Public Property AutoHeight As Boolean = True
@@ -200,28 +160,14 @@ Namespace XtraEditors.Repository
         Public Property AccessibleName As String = ""
         Public Property NullText As String = ""
         Public Property NullValuePrompt As String = ""
-        Public ReadOnly Property Buttons As New XtraEditors.Controls.EditorButtonCollection
+        Public ReadOnly Property Buttons As New Utils.ColeccionAvisada(Of XtraEditors.Controls.EditorButton)
         Public ReadOnly Property AdvancedModeOptions As New AdvancedModeOptions
         Public ReadOnly Property Appearance As New Utils.AppearanceObject
         Public ReadOnly Property EditFormat As New Utils.FormatInfo
         Public ReadOnly Property DisplayFormat As New Utils.FormatInfo
+        Public Property UseAdvancedMode As Utils.DefaultBoolean = Utils.DefaultBoolean.Default
 
         Friend Event Cambiado As EventHandler
-
-        Public Sub New()
-            AdvancedModeOptions.objDueño = Me
-        End Sub
-
-        ''' <summary>Con True, la etiqueta de AdvancedModeOptions se ve encima del editor.</summary>
-        Public Property UseAdvancedMode As Utils.DefaultBoolean
-            Get
-                Return mUsarAvanzado
-            End Get
-            Set(value As Utils.DefaultBoolean)
-                mUsarAvanzado = value
-                AvisarCambio()
-            End Set
-        End Property
 
         Friend Sub AvisarCambio()
             RaiseEvent Cambiado(Me, EventArgs.Empty)
@@ -250,67 +196,13 @@ Namespace XtraEditors.Repository
         Public ReadOnly Property CalendarTimeProperties As New RepositoryItem
     End Class
 
-    ''' <summary>Lista de un ComboBoxEdit; avisa de cada cambio para que el editor la muestre.</summary>
-    Public Class ComboBoxItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of Object)
-
-        Friend Event Cambiado As EventHandler
-
-        Public Sub AddRange(ByVal elementos As Object())
-            For Each o As Object In elementos
-                Add(o)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Object)
-            MyBase.InsertItem(index, item)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As Object)
-            MyBase.SetItem(index, item)
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent Cambiado(Me, EventArgs.Empty)
-        End Sub
-    End Class
-
     Public Class RepositoryItemComboBox
         Inherits RepositoryItemTextEdit
 
-        Private mbOrdenado As Boolean
-        Private mEstilo As XtraEditors.Controls.TextEditStyles = XtraEditors.Controls.TextEditStyles.Standard
-
-        Public ReadOnly Property Items As New ComboBoxItemCollection
+        Public ReadOnly Property Items As New Utils.ColeccionAvisada(Of Object)
         Public Property ImmediatePopup As Boolean
-
         Public Property Sorted As Boolean
-            Get
-                Return mbOrdenado
-            End Get
-            Set(value As Boolean)
-                mbOrdenado = value
-                AvisarCambio()
-            End Set
-        End Property
-
-        Public Property TextEditStyle As XtraEditors.Controls.TextEditStyles
-            Get
-                Return mEstilo
-            End Get
-            Set(value As XtraEditors.Controls.TextEditStyles)
-                mEstilo = value
-                AvisarCambio()
-            End Set
-        End Property
+        Public Property TextEditStyle As XtraEditors.Controls.TextEditStyles = XtraEditors.Controls.TextEditStyles.Standard
     End Class
 
     Public Class CheckBoxOptions

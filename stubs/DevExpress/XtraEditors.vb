@@ -36,6 +36,14 @@ Namespace XtraEditors
         [Single]
     End Enum
 
+    Friend Module Bordes
+        ''' <summary>El borde de Windows Forms de un estilo: NoBorder (y Default si bSinPorDefecto) sin borde.</summary>
+        Friend Function BordeDe(ByVal estilo As XtraEditors.Controls.BorderStyles, ByVal bSinPorDefecto As Boolean) As System.Windows.Forms.BorderStyle
+            Dim bSin As Boolean = estilo = XtraEditors.Controls.BorderStyles.NoBorder OrElse (bSinPorDefecto AndAlso estilo = XtraEditors.Controls.BorderStyles.Default)
+            Return If(bSin, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+        End Function
+    End Module
+
     Public Class XtraForm
         Inherits Form
 
@@ -97,8 +105,7 @@ Namespace XtraEditors
             End Get
             Set(value As XtraEditors.Controls.BorderStyles)
                 mBorde = value
-                MyBase.BorderStyle = If(value = XtraEditors.Controls.BorderStyles.NoBorder OrElse value = XtraEditors.Controls.BorderStyles.Default,
-                                        System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+                MyBase.BorderStyle = BordeDe(value, True)
             End Set
         End Property
 
@@ -150,7 +157,7 @@ Namespace XtraEditors
             End Get
             Set(value As XtraEditors.Controls.BorderStyles)
                 mBorde = value
-                MyBase.BorderStyle = If(value = XtraEditors.Controls.BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+                MyBase.BorderStyle = BordeDe(value, False)
             End Set
         End Property
 
@@ -233,7 +240,12 @@ Namespace XtraEditors
             Size = New Size(100, 20)
         End Sub
 
-        ''' <summary>Aplica al control lo que cambió en Properties.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            PropiedadesCambiadas()
+        End Sub
+
+        ''' <summary>Aplica al control lo que dice Properties (al crearse y cuando cambia).</summary>
         Protected Overridable Sub PropiedadesCambiadas()
             lblEtiqueta.Text = objProps.AdvancedModeOptions.Label
             lblEtiqueta.Visible = objProps.UseAdvancedMode = Utils.DefaultBoolean.True AndAlso lblEtiqueta.Text <> ""
@@ -349,7 +361,7 @@ Namespace XtraEditors
         End Sub
 
         Private Sub Items_Cambiado(sender As Object, e As EventArgs)
-            Dim lista As Repository.ComboBoxItemCollection = Properties.Items
+            Dim lista As Utils.ColeccionAvisada(Of Object) = Properties.Items
             If lista.Count = cbo.Items.Count + 1 AndAlso Not cbo.Sorted Then
                 cbo.Items.Add(lista(lista.Count - 1))
             ElseIf lista.Count = 0 Then
@@ -371,15 +383,6 @@ Namespace XtraEditors
                 If value < -1 OrElse value >= cbo.Items.Count Then value = -1
                 cbo.SelectedIndex = value
                 If value = -1 AndAlso cbo.DropDownStyle <> ComboBoxStyle.DropDownList Then cbo.Text = ""
-            End Set
-        End Property
-
-        Public Property SelectedItem As Object
-            Get
-                Return cbo.SelectedItem
-            End Get
-            Set(value As Object)
-                cbo.SelectedItem = value
             End Set
         End Property
 
@@ -449,15 +452,6 @@ Namespace XtraEditors
             End Set
         End Property
 
-        Public Property DateTime As Date
-            Get
-                Return dtp.Value.Date
-            End Get
-            Set(value As Date)
-                EditValue = value
-            End Set
-        End Property
-
         Public Overrides Property Text As String
             Get
                 If bVacio OrElse dtp Is Nothing Then Return ""
@@ -473,10 +467,9 @@ Namespace XtraEditors
     Public Class CheckEdit
         Inherits BaseEdit
 
-        Private WithEvents chk As CheckBox
+        Private chk As CheckBox
 
         Public ReadOnly Property Properties As Repository.RepositoryItemCheckEdit
-        Public Event CheckedChanged As EventHandler
 
         Public Sub New()
             Me.New(New Repository.RepositoryItemCheckEdit)
@@ -521,9 +514,6 @@ Namespace XtraEditors
             End Set
         End Property
 
-        Private Sub chk_CheckedChanged(sender As Object, e As EventArgs) Handles chk.CheckedChanged
-            RaiseEvent CheckedChanged(Me, e)
-        End Sub
     End Class
 
     ''' <summary>Lista sobre un ListBox; Text es el texto del elemento seleccionado.</summary>
@@ -571,7 +561,7 @@ Namespace XtraEditors
             End Get
             Set(value As XtraEditors.Controls.BorderStyles)
                 mBorde = value
-                MyBase.BorderStyle = If(value = XtraEditors.Controls.BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+                MyBase.BorderStyle = BordeDe(value, False)
             End Set
         End Property
 
@@ -604,7 +594,7 @@ Namespace XtraEditors
             End Get
             Set(value As XtraEditors.Controls.BorderStyles)
                 mBorde = value
-                MyBase.BorderStyle = If(value = XtraEditors.Controls.BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+                MyBase.BorderStyle = BordeDe(value, False)
             End Set
         End Property
 
@@ -701,7 +691,6 @@ Namespace XtraEditors
         Public ReadOnly Property Properties As Repository.RepositoryItemSearchLookUpEdit
         Public Event Popup As EventHandler
         Public Event QueryCloseUp As System.ComponentModel.CancelEventHandler
-        Public Event CloseUp As EventHandler
         Public Event EditValueChanged As EventHandler
 
         Public Sub New()
@@ -780,7 +769,6 @@ Namespace XtraEditors
             Dim frm As frmDesplegable = frmPopup
             frmPopup = Nothing
             frm.Close()
-            RaiseEvent CloseUp(Me, EventArgs.Empty)
         End Sub
 
         ''' <summary>El usuario eligió la fila h del desplegable.</summary>

@@ -17,7 +17,7 @@ Namespace XtraGrid
         Private mOrigen As Object
         Private lstMapa As New List(Of Integer)
         Private bCargando As Boolean
-        Private bPendiente As Boolean
+        Private ReadOnly objRefresco As Utils.RefrescoAplazado
         Private bAvisadoCambiando As Boolean
 
         ''' <summary>Solo lectura aunque la vista sea editable (la rejilla de un desplegable).</summary>
@@ -38,6 +38,7 @@ Namespace XtraGrid
             Controls.Add(dgv)
             Controls.Add(lblBandas)
             Size = New Size(400, 200)
+            objRefresco = New Utils.RefrescoAplazado(Me, AddressOf Refrescar)
         End Sub
 
         Public Property MainView As Views.Base.BaseView
@@ -91,14 +92,7 @@ Namespace XtraGrid
 
         ''' <summary>Vuelve a pintar la vista cuando el bucle de mensajes quede libre.</summary>
         Friend Sub ProgramarRefresco()
-            If bPendiente OrElse IsDisposed Then Return
-            bPendiente = True
-            If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Refrescar))
-        End Sub
-
-        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
-            MyBase.OnHandleCreated(e)
-            If bPendiente Then BeginInvoke(New MethodInvoker(AddressOf Refrescar))
+            objRefresco.Programar()
         End Sub
 
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
@@ -127,10 +121,8 @@ Namespace XtraGrid
 
         ''' <summary>Reconstruye columnas y filas del DataGridView desde la vista.</summary>
         Friend Sub Refrescar()
-            bPendiente = False
-            If IsDisposed Then Return
             Dim vista As Views.Grid.GridView = VistaRejilla()
-            Dim nFoco As Integer = If(vista Is Nothing, 0, vista.FocoGuardado)
+            Dim nFoco As Integer = If(vista Is Nothing, 0, vista.FocusedRowHandle)
             Dim sColActual As String = Nothing
             If dgv.CurrentCell IsNot Nothing Then sColActual = DirectCast(dgv.Columns(dgv.CurrentCell.ColumnIndex).Tag, XtraGrid.Columns.GridColumn).FieldName
             Dim nPrimera As Integer = Math.Max(dgv.FirstDisplayedScrollingRowIndex, 0)
@@ -238,7 +230,7 @@ Namespace XtraGrid
 
         ''' <summary>Lleva la selección a la fila de datos h (FocusedRowHandle puesto por código).</summary>
         Friend Sub SeleccionarFila(ByVal h As Integer)
-            If bCargando OrElse bPendiente Then Return
+            If bCargando OrElse objRefresco.Pendiente Then Return
             Dim nFila As Integer = lstMapa.IndexOf(h)
             If nFila < 0 OrElse dgv.Columns.Count = 0 Then Return
             bCargando = True
@@ -312,7 +304,7 @@ Namespace XtraGrid
         End Sub
 
         Private Sub dgv_ColumnWidthChanged(sender As Object, e As DataGridViewColumnEventArgs) Handles dgv.ColumnWidthChanged
-            If Not bCargando AndAlso e.Column.Tag IsNot Nothing Then DirectCast(e.Column.Tag, XtraGrid.Columns.GridColumn).mAncho = e.Column.Width
+            If Not bCargando AndAlso e.Column.Tag IsNot Nothing Then DirectCast(e.Column.Tag, XtraGrid.Columns.GridColumn).Width = e.Column.Width
         End Sub
 
         Private Sub dgv_KeyDown(sender As Object, e As KeyEventArgs) Handles dgv.KeyDown
@@ -361,18 +353,7 @@ End Namespace
 Namespace XtraGrid.Columns
 
     Public Class OptionsColumn
-        Friend objColumna As GridColumn
-        Private mbEditar As Boolean = True
-
-        Public Property AllowEdit As Boolean
-            Get
-                Return mbEditar
-            End Get
-            Set(value As Boolean)
-                mbEditar = value
-                objColumna.Cambiada()
-            End Set
-        End Property
+        Public Property AllowEdit As Boolean = True
     End Class
 
     ''' <summary>
@@ -381,68 +362,23 @@ Namespace XtraGrid.Columns
     ''' </summary>
     Public Class GridColumn
         Friend mVista As Views.Grid.GridView
-        Friend mAncho As Integer = 75
         Friend sFiltro As String = ""
-        Private msCampo As String = ""
-        Private msTitulo As String = ""
         Private mnGrupo As Integer = -1
         Private mnIndicePendiente As Integer = -1
-        Private mEditor As XtraEditors.Repository.RepositoryItem
 
+        Public Property FieldName As String = ""
+        Public Property Caption As String = ""
+        Public Property Width As Integer = 75
+        Public Property ColumnEdit As XtraEditors.Repository.RepositoryItem
         Public Property Name As String = ""
         Public Property UnboundType As Data.UnboundColumnType
-        Public ReadOnly Property OptionsColumn As New OptionsColumn With {.objColumna = Me}
+        Public ReadOnly Property OptionsColumn As New OptionsColumn
         Public ReadOnly Property AppearanceHeader As New Utils.AppearanceObject
-        Public ReadOnly Property AppearanceCell As New Utils.AppearanceObject
 
         Public ReadOnly Property View As Views.Grid.GridView
             Get
                 Return mVista
             End Get
-        End Property
-
-        Friend Sub Cambiada()
-            If mVista IsNot Nothing Then mVista.Invalidar(False)
-        End Sub
-
-        Public Property FieldName As String
-            Get
-                Return msCampo
-            End Get
-            Set(value As String)
-                msCampo = If(value, "")
-                Cambiada()
-            End Set
-        End Property
-
-        Public Property Caption As String
-            Get
-                Return msTitulo
-            End Get
-            Set(value As String)
-                msTitulo = If(value, "")
-                Cambiada()
-            End Set
-        End Property
-
-        Public Property Width As Integer
-            Get
-                Return mAncho
-            End Get
-            Set(value As Integer)
-                mAncho = value
-                Cambiada()
-            End Set
-        End Property
-
-        Public Property ColumnEdit As XtraEditors.Repository.RepositoryItem
-            Get
-                Return mEditor
-            End Get
-            Set(value As XtraEditors.Repository.RepositoryItem)
-                mEditor = value
-                Cambiada()
-            End Set
         End Property
 
         Public Property GroupIndex As Integer
@@ -483,14 +419,7 @@ Namespace XtraGrid.Columns
         Public ReadOnly Property ColumnType As Type
             Get
                 Dim tabla As DataTable = If(mVista Is Nothing, Nothing, mVista.Tabla)
-                If tabla IsNot Nothing AndAlso tabla.Columns.Contains(msCampo) Then Return tabla.Columns(msCampo).DataType
-                Select Case UnboundType
-                    Case Data.UnboundColumnType.Boolean : Return GetType(Boolean)
-                    Case Data.UnboundColumnType.String : Return GetType(String)
-                    Case Data.UnboundColumnType.Integer : Return GetType(Integer)
-                    Case Data.UnboundColumnType.Decimal : Return GetType(Decimal)
-                    Case Data.UnboundColumnType.DateTime : Return GetType(DateTime)
-                End Select
+                If tabla IsNot Nothing AndAlso tabla.Columns.Contains(FieldName) Then Return tabla.Columns(FieldName).DataType
                 Return GetType(Object)
             End Get
         End Property
@@ -547,13 +476,6 @@ Namespace XtraGrid.Columns
             Add(col)
             Return col
         End Function
-
-        Public Sub Remove(ByVal col As GridColumn)
-            lstColumnas.Remove(col)
-            mVista.lstVisibles.Remove(col)
-            col.mVista = Nothing
-            mVista.Invalidar(True)
-        End Sub
 
         Public Sub Clear()
             For Each col As GridColumn In lstColumnas
@@ -903,10 +825,6 @@ Namespace XtraGrid.Views.Grid
             End Get
         End Property
 
-        Public Function GetDataRow(ByVal h As Integer) As DataRow
-            Return FilaDatos(h)
-        End Function
-
         ''' <summary>Valor de la celda; Nothing fuera de las filas o si la tabla no tiene ese campo.</summary>
         Public Function GetRowCellValue(ByVal h As Integer, ByVal sCampo As String) As Object
             Dim fila As DataRow = FilaDatos(h)
@@ -914,16 +832,8 @@ Namespace XtraGrid.Views.Grid
             Return fila(sCampo)
         End Function
 
-        Public Function GetRowCellValue(ByVal h As Integer, ByVal col As XtraGrid.Columns.GridColumn) As Object
-            Return If(col Is Nothing, Nothing, GetRowCellValue(h, col.FieldName))
-        End Function
-
         Public Function GetFocusedRowCellValue(ByVal sCampo As String) As Object
             Return GetRowCellValue(FocusedRowHandle, sCampo)
-        End Function
-
-        Public Function GetFocusedRowCellValue(ByVal col As XtraGrid.Columns.GridColumn) As Object
-            Return GetRowCellValue(FocusedRowHandle, col)
         End Function
 
         ''' <summary>Guarda el valor en la fila y avisa con CellValueChanged.</summary>
@@ -932,10 +842,6 @@ Namespace XtraGrid.Views.Grid
             If fila Is Nothing OrElse Not mTabla.Columns.Contains(sCampo) Then Return
             fila(sCampo) = If(oValor, DBNull.Value)
             RaiseEvent CellValueChanged(Me, New Base.CellValueChangedEventArgs(h, Columns(sCampo), oValor))
-        End Sub
-
-        Public Sub SetRowCellValue(ByVal h As Integer, ByVal col As XtraGrid.Columns.GridColumn, ByVal oValor As Object)
-            SetRowCellValue(h, col.FieldName, oValor)
         End Sub
 
         Friend Sub AvisarCambiando(ByVal h As Integer, ByVal col As XtraGrid.Columns.GridColumn, ByVal oValor As Object)
@@ -958,12 +864,6 @@ Namespace XtraGrid.Views.Grid
                 mnFoco = value
                 If mGrid IsNot Nothing Then mGrid.SeleccionarFila(value)
             End Set
-        End Property
-
-        Friend ReadOnly Property FocoGuardado As Integer
-            Get
-                Return FocusedRowHandle
-            End Get
         End Property
 
         Friend Sub FocoDesdeRejilla(ByVal h As Integer)
@@ -1066,54 +966,16 @@ End Namespace
 Namespace XtraGrid.Views.BandedGrid
 
     Public Class GridBand
-        Friend objVista As BandedGridView
-        Private msTitulo As String = ""
-
         Public Property Name As String = ""
+        Public Property Caption As String = ""
         Public Property VisibleIndex As Integer
-
-        Public Property Caption As String
-            Get
-                Return msTitulo
-            End Get
-            Set(value As String)
-                msTitulo = If(value, "")
-                If objVista IsNot Nothing Then objVista.Invalidar(False)
-            End Set
-        End Property
-    End Class
-
-    Public Class GridBandCollection
-        Inherits System.Collections.ObjectModel.Collection(Of GridBand)
-
-        Private ReadOnly mVista As BandedGridView
-
-        Friend Sub New(ByVal vista As BandedGridView)
-            mVista = vista
-        End Sub
-
-        Public Sub AddRange(ByVal bandas As GridBand())
-            For Each banda As GridBand In bandas
-                Add(banda)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As GridBand)
-            MyBase.InsertItem(index, item)
-            item.objVista = mVista
-            mVista.Invalidar(False)
-        End Sub
     End Class
 
     ''' <summary>Vista por bandas: una rejilla con los títulos de sus bandas encima de las cabeceras.</summary>
     Public Class BandedGridView
         Inherits Grid.GridView
 
-        Public ReadOnly Property Bands As GridBandCollection
-
-        Public Sub New()
-            Bands = New GridBandCollection(Me)
-        End Sub
+        Public ReadOnly Property Bands As New Utils.ColeccionAvisada(Of GridBand)
     End Class
 
 End Namespace

@@ -27,13 +27,10 @@ Namespace XtraWizard
 
         Friend objWizard As WizardControl
         Private mbSiguiente As Boolean = True
-        Private mbAtras As Boolean = True
-        Private mbCancelar As Boolean = True
-        Private mbFinalizar As Boolean = True
 
-        Private Sub Avisar()
-            If objWizard IsNot Nothing Then objWizard.Mostrar()
-        End Sub
+        Public Property AllowBack As Boolean = True
+        Public Property AllowCancel As Boolean = True
+        Public Property AllowFinish As Boolean = True
 
         Public Property AllowNext As Boolean
             Get
@@ -41,47 +38,7 @@ Namespace XtraWizard
             End Get
             Set(value As Boolean)
                 mbSiguiente = value
-                Avisar()
-            End Set
-        End Property
-
-        Public Property AllowBack As Boolean
-            Get
-                Return mbAtras
-            End Get
-            Set(value As Boolean)
-                mbAtras = value
-                Avisar()
-            End Set
-        End Property
-
-        Public Property AllowCancel As Boolean
-            Get
-                Return mbCancelar
-            End Get
-            Set(value As Boolean)
-                mbCancelar = value
-                Avisar()
-            End Set
-        End Property
-
-        Public Property AllowFinish As Boolean
-            Get
-                Return mbFinalizar
-            End Get
-            Set(value As Boolean)
-                mbFinalizar = value
-                Avisar()
-            End Set
-        End Property
-
-        Public Overrides Property Text As String
-            Get
-                Return MyBase.Text
-            End Get
-            Set(value As String)
-                MyBase.Text = value
-                Avisar()
+                If objWizard IsNot Nothing Then objWizard.Mostrar()
             End Set
         End Property
     End Class
@@ -97,32 +54,9 @@ Namespace XtraWizard
         Public Property ProceedText As String = ""
     End Class
 
-    Public Class WizardPageCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BaseWizardPage)
-
-        Private ReadOnly objWizard As WizardControl
-
-        Friend Sub New(ByVal wizard As WizardControl)
-            objWizard = wizard
-        End Sub
-
-        Public Sub AddRange(ByVal paginas As BaseWizardPage())
-            For Each pagina As BaseWizardPage In paginas
-                Add(pagina)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As BaseWizardPage)
-            MyBase.InsertItem(index, item)
-            item.objWizard = objWizard
-            If Not objWizard.Controls.Contains(item) Then objWizard.Controls.Add(item)
-            objWizard.Mostrar()
-        End Sub
-    End Class
-
     ''' <summary>
     ''' Asistente: Siguiente lanza NextClick y, si el manejador no lo marca Handled ni cambia de
-    ''' página, pasa a la siguiente; Finalizar y Cancelar cierran el formulario salvo Handled.
+    ''' página, pasa a la siguiente; Finalizar y Cancelar cierran el formulario.
     ''' </summary>
     Public Class WizardControl
         Inherits Control
@@ -137,20 +71,16 @@ Namespace XtraWizard
         Private mnPagina As Integer
         Private bPaginaFijada As Boolean
         Private mbUsarCancelar As Boolean = True
-        Private mbUsarAceptar As Boolean = True
 
-        Public ReadOnly Property Pages As WizardPageCollection
+        Public ReadOnly Property Pages As New Utils.ColeccionAvisada(Of BaseWizardPage)
         Public Property AllowPagePadding As Boolean = True
         Public Property WizardStyle As WizardStyle
+        Public Property UseAcceptButton As Boolean = True
 
         Public Event NextClick As WizardCommandButtonClickEventHandler
-        Public Event PrevClick As WizardCommandButtonClickEventHandler
-        Public Event FinishClick As System.ComponentModel.CancelEventHandler
-        Public Event CancelClick As System.ComponentModel.CancelEventHandler
-        Public Event SelectedPageChanged As EventHandler
 
         Public Sub New()
-            Pages = New WizardPageCollection(Me)
+            AddHandler Pages.Cambiado, AddressOf Pages_Cambiado
             lblTitulo = New Label With {.Dock = DockStyle.Top, .Height = 40, .Padding = New Padding(12, 0, 0, 0),
                 .TextAlign = ContentAlignment.MiddleLeft, .Font = New Font(Control.DefaultFont.FontFamily, 13.0F)}
             pnlBotones = New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 44, .FlowDirection = FlowDirection.RightToLeft,
@@ -163,6 +93,14 @@ Namespace XtraWizard
             Controls.Add(lblTitulo)
             Controls.Add(pnlBotones)
             BackColor = Color.White
+        End Sub
+
+        Private Sub Pages_Cambiado(sender As Object, e As EventArgs)
+            For Each pagina As BaseWizardPage In Pages
+                pagina.objWizard = Me
+                If Not Controls.Contains(pagina) Then Controls.Add(pagina)
+            Next
+            Mostrar()
         End Sub
 
         Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
@@ -188,10 +126,8 @@ Namespace XtraWizard
             Set(value As Integer)
                 bPaginaFijada = True
                 If value < 0 OrElse value >= Pages.Count Then Return
-                Dim bCambia As Boolean = value <> mnPagina
                 mnPagina = value
                 Mostrar()
-                If bCambia Then RaiseEvent SelectedPageChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -231,17 +167,7 @@ Namespace XtraWizard
             End Set
         End Property
 
-        Public Property UseAcceptButton As Boolean
-            Get
-                Return mbUsarAceptar
-            End Get
-            Set(value As Boolean)
-                mbUsarAceptar = value
-                AplicarBotonesFormulario()
-            End Set
-        End Property
-
-        ''' <summary>Con UseCancelButton Escape pulsa Cancelar; con UseAcceptButton Intro pulsa Siguiente.</summary>
+        ''' <summary>Con UseCancelButton, Escape pulsa Cancelar.</summary>
         Private Sub AplicarBotonesFormulario()
             Dim frm As Form = FindForm()
             If frm Is Nothing Then Return
@@ -249,11 +175,6 @@ Namespace XtraWizard
                 frm.CancelButton = btnCancelar
             ElseIf frm.CancelButton Is btnCancelar Then
                 frm.CancelButton = Nothing
-            End If
-            If mbUsarAceptar Then
-                frm.AcceptButton = btnSiguiente
-            ElseIf frm.AcceptButton Is btnSiguiente Then
-                frm.AcceptButton = Nothing
             End If
         End Sub
 
@@ -270,22 +191,11 @@ Namespace XtraWizard
         End Sub
 
         Private Sub btnAtras_Click(sender As Object, e As EventArgs) Handles btnAtras.Click
-            Dim args As New WizardCommandButtonClickEventArgs(SelectedPage)
-            bPaginaFijada = False
-            RaiseEvent PrevClick(Me, args)
-            If Not args.Handled AndAlso Not bPaginaFijada Then SetPreviousPage()
+            SetPreviousPage()
         End Sub
 
-        Private Sub btnFinalizar_Click(sender As Object, e As EventArgs) Handles btnFinalizar.Click
-            Dim args As New System.ComponentModel.CancelEventArgs
-            RaiseEvent FinishClick(Me, args)
-            If Not args.Cancel AndAlso FindForm() IsNot Nothing Then FindForm().Close()
-        End Sub
-
-        Private Sub btnCancelar_Click(sender As Object, e As EventArgs) Handles btnCancelar.Click
-            Dim args As New System.ComponentModel.CancelEventArgs
-            RaiseEvent CancelClick(Me, args)
-            If Not args.Cancel AndAlso FindForm() IsNot Nothing Then FindForm().Close()
+        Private Sub btnFinalizar_Click(sender As Object, e As EventArgs) Handles btnFinalizar.Click, btnCancelar.Click
+            If FindForm() IsNot Nothing Then FindForm().Close()
         End Sub
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
