@@ -1,4 +1,3 @@
-Imports System.Net.Mail
 
 ''' <summary>
 ''' Envío de correos con System.Net.Mail. El servidor (o la carpeta de recogida) y el remitente

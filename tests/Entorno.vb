@@ -1,5 +1,3 @@
-Imports System.Reflection
-Imports System.Threading
 
 ' El módulo guarda estado compartido (modInformes.report, c:\Temp\tmpReport.repx...): una prueba cada vez.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>

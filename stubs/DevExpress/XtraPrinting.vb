@@ -1,7 +1,6 @@
 ' Stand-in for the DevExpress reporting suite (commercial, not served): printing and preview of the
 ' plain report engine's pages. The PDF is written with iTextSharp; the viewer draws the pages; a
 ' printer is a device, so printing writes a PDF (see ReportPrintTool).
-Imports System.IO
 Imports iTextSharp.text.pdf
 
 Namespace XtraPrinting

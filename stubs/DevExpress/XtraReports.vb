@@ -3,11 +3,6 @@
 ' report's existing bands; CreateDocument fills them row by row from the DataSource into pages of
 ' text lines (each line keeps its band's back colour). The viewer, the PDF export and the printer
 ' (a device: it writes PDF files) all show those pages. Scripts are not run.
-Imports System.Collections.ObjectModel
-Imports System.Globalization
-Imports System.IO
-Imports System.Text
-Imports System.Xml
 
 Namespace XtraReports
 

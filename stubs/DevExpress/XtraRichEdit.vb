@@ -1,8 +1,6 @@
 ' Stand-in for the DevExpress reporting suite's rich text editor (commercial, not served): a
 ' RichTextBox with the members the module uses (Text, RtfText, loading an HTML file as text,
 ' inserting RTF at a position).
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Namespace XtraRichEdit
 
