@@ -13,7 +13,7 @@ Imports DevExpress.XtraGrid.Views.Grid
 Public Class clsBuscarGridSearchControl
 
     ''' <summary>Carpeta donde se guarda la configuración de cada rejilla.</summary>
-    Public sCarpetaRejillas As String = Path.Combine(Application.StartupPath, "Rejillas")
+    Private sCarpetaRejillas As String = Path.Combine(Application.StartupPath, "Rejillas")
 
     Private mGrid As GridControl
     Private mVista As GridView
@@ -38,7 +38,7 @@ Public Class clsBuscarGridSearchControl
     End Sub
 
     ''' <summary>Archivo de la configuración guardada de esta rejilla.</summary>
-    Public Function RutaRejilla() As String
+    Private Function RutaRejilla() As String
         Return Path.Combine(sCarpetaRejillas, msNombre & "_" & mGrid.Name & ".xml")
     End Function
 
@@ -79,7 +79,7 @@ Public Class clsBuscarGridSearchControl
     End Sub
 
     ''' <summary>Muestra u oculta la fila de filtros de cada columna.</summary>
-    Public Sub ActivarFiltros()
+    Private Sub ActivarFiltros()
         mVista.OptionsView.ShowAutoFilterRow = Not mVista.OptionsView.ShowAutoFilterRow
     End Sub
 
@@ -87,7 +87,7 @@ Public Class clsBuscarGridSearchControl
     ''' Escribe en sRuta un libro de Excel con las columnas visibles (en su orden, con su título)
     ''' y las filas que muestra la rejilla.
     ''' </summary>
-    Public Sub ExportarExcel(ByVal sRuta As String)
+    Private Sub ExportarExcel(ByVal sRuta As String)
         Dim lstColumnas As New List(Of GridColumn)
         For Each colRejilla As GridColumn In mVista.Columns
             If colRejilla.Visible AndAlso colRejilla.VisibleIndex >= 0 Then lstColumnas.Add(colRejilla)
@@ -144,24 +144,24 @@ Public Class clsBuscarGridSearchControl
     End Sub
 
     ''' <summary>Guarda el orden, los anchos y la visibilidad de las columnas.</summary>
-    Public Sub GuardarRejilla()
+    Private Sub GuardarRejilla()
         Directory.CreateDirectory(sCarpetaRejillas)
         mVista.SaveLayoutToXml(RutaRejilla())
     End Sub
 
     ''' <summary>Vuelve al estado original de las columnas y olvida la configuración guardada.</summary>
-    Public Sub ReiniciarRejilla()
+    Private Sub ReiniciarRejilla()
         If File.Exists(msRejillaOriginal) Then mVista.RestoreLayoutFromXml(msRejillaOriginal)
         If File.Exists(RutaRejilla()) Then File.Delete(RutaRejilla())
     End Sub
 
     ''' <summary>Combina (o separa) las celdas contiguas de igual valor.</summary>
-    Public Sub CombinarCeldas()
+    Private Sub CombinarCeldas()
         mVista.OptionsView.AllowCellMerge = Not mVista.OptionsView.AllowCellMerge
     End Sub
 
     ''' <summary>Quita los filtros de todas las columnas y el texto de búsqueda.</summary>
-    Public Sub QuitarFiltros()
+    Private Sub QuitarFiltros()
         mVista.ClearColumnsFilter()
         mVista.ActiveFilterString = ""
         mBuscar.Text = ""

@@ -13,8 +13,6 @@ Public Class clsEnvioEmails
     Public Importance As Integer
     Public bConfirmacionLectura As Boolean
     Public UtilizarClaseExport As Boolean
-    ''' <summary>Motivo del último envío fallido.</summary>
-    Public sUltimoError As String = ""
 
     Public Sub AdjuntarArchivo(ByVal sRuta As String)
         m_arAttachment.Add(sRuta)
@@ -37,7 +35,6 @@ Public Class clsEnvioEmails
     Public Function EnvioEmails(ByVal sPara As String, ByVal sAsunto As String, ByVal sCuerpo As String,
                                 ByVal lstCopias As DevExpress.XtraEditors.CheckedListBoxControl, ByVal ctlTexto As ctlProcesadorTexto,
                                 ByVal bHtml As Boolean, ByVal bReiniciar As Boolean) As Boolean
-        sUltimoError = ""
         Try
             Using mensaje As New MailMessage
                 Dim smtpConfig = TryCast(System.Configuration.ConfigurationManager.GetSection("system.net/mailSettings/smtp"), System.Net.Configuration.SmtpSection)
@@ -82,8 +79,7 @@ Public Class clsEnvioEmails
                 bConfirmacionLectura = False
             End If
             Return True
-        Catch ex As Exception
-            sUltimoError = ex.Message
+        Catch
             Return False
         End Try
     End Function
