@@ -137,7 +137,7 @@ INSERT INTO InformesClasi (IdInforme, NombreInforme, TablaCampo, CampoReal, Camp
 INSERT INTO InformesFiltros (idInfoCon, Informe, strFiltro, strFiltroSql) VALUES (1, 'Listado de clientes', 'Población igual a Valencia', 'Clientes.strPoblacion =´Valencia´');
 INSERT INTO InformesEfe (idInfoCon, Informe, strFiltro, strFiltroSql) VALUES (1, 'Listado de clientes', 'De baja igual a No', 'Clientes.bolBaja=0');
 
--- Formato "Factura" (grupo Factura de Ventas): filas en cebra, subinforme de líneas y total NOCEROS.
+-- Formato "Factura" (grupo Factura de Ventas): filas en cebra, subinforme de líneas, total NOCEROS y firma a elegir (lblFirma).
 -- El subinforme se llama como su fila de InformesNew: sub_<columna del subinforme>_<columna de la fila actual>.
 INSERT INTO InformesNew (sNombreReport, sDescripcion, sSql, sGroupBy, sOrderBy, sGrupo, bFormato, bNoVerPrecios, bUtilizaODD, sColorODD1, sColorODD2, bUtilizaPdfs, sTodoEntero)
 VALUES ('Factura', 'Factura con líneas',
@@ -175,6 +175,7 @@ VALUES ('Factura', 'Factura con líneas',
         </Item4>
         <Item5 Ref="13" ControlType="XRSubreport" Name="subFacLineas_strNumFactura_strNumFactura" LocationFloat="0, 50" SizeF="790, 120" />
         <Item6 Ref="14" ControlType="XRLabel" Name="lblTextoTotal" Text="Total" LocationFloat="540, 175" SizeF="100, 20" />
+        <Item8 Ref="17" ControlType="XRLabel" Name="lblFirma" Text="Firma" LocationFloat="0, 175" SizeF="200, 20" />
         <Item7 Ref="15" ControlType="XRLabel" Name="lblTotal" Tag="NOCEROS" TextFormatString="{0:n2}" LocationFloat="650, 175" SizeF="110, 20">
           <DataBindings>
             <Item1 Ref="16" PropertyName="Text" DataMember="numTotal" FormatString="{0:n2}" />

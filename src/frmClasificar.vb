@@ -181,7 +181,7 @@ Public Class frmClasificar
         cboTablaCampo.Focus()
         If TablaCtrl <> "" Then cboTablaCampo.Text = TablaCtrl
         cmdEditar.Visible = False : cmdEliminar.Visible = False
-        cmdCancelar.Visible = False : cmdValidar.Visible = False
+        cmdCancelar.Visible = (sModo = "ALTAS") : cmdValidar.Visible = (sModo = "ALTAS")
     End Sub
 
     Private Sub Cancelar()
@@ -191,6 +191,7 @@ Public Class frmClasificar
         sModo = "CONSULTAS"
         cmdEditar.Visible = False : cmdEliminar.Visible = False
         cmdCancelar.Visible = False : cmdValidar.Visible = False
+        cmdNuevo.Visible = True
         GridControl.Enabled = True
     End Sub
 
@@ -220,7 +221,8 @@ Public Class frmClasificar
         ' Without a key there is nothing to look up.
         If txtIdInforme.Text = "" Then Exit Sub
 
-        obClasi = objFunciones.ConsultarRegistroNew("InformesClasi", txtIdInforme.Tag, txtIdInforme.Text, 1)
+        ' In add mode the key is the one being added, as Aceptar builds it.
+        obClasi = objFunciones.ConsultarRegistroNew("InformesClasi", txtIdInforme.Tag, If(sModo = "ALTAS", sNombreInforme & cboDataField.Text, txtIdInforme.Text), 1)
         Select Case sModo
 
             Case "ALTAS"

@@ -387,6 +387,7 @@ Public Class frmEnviarEmail
                     sCliProve = objFunciones.Vinculo("FacClientes", "strNomCliente", "strNumFactura", sNumDoc, NumTipoDato.Texto, NumTipoDato.Texto, "", False, Nothing)
 
                     '-----RECUPERACIÓN DE REFERENCIAS DE ARTICULOS/SERVICIOS PARA AÑADIR TEXTO A ASUNTO CORREO----
+                    nIdEvento = objFunciones.Vinculo("FacClientes", "numIdEvento", "strNumFactura", sNumDoc, NumTipoDato.Texto, NumTipoDato.Numerico, "", False, Nothing)
                     If nIdEvento > 0 Then
                         sReferencia = objFunciones.Vinculo("CRM_Eventos", "strNombreCliente", "numID", nIdEvento, NumTipoDato.Numerico, NumTipoDato.Texto, "", False, Nothing)
                     Else

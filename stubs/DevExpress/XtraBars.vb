@@ -290,11 +290,22 @@ Namespace XtraBars.Navigation
 
     Public Delegate Sub NavElementClickEventHandler(ByVal sender As Object, ByVal e As NavElementEventArgs)
 
-    ''' <summary>Elemento del panel de navegación: un botón con su título.</summary>
+    ''' <summary>Elemento del panel de navegación: un botón con su título (avisa al cambiarlo).</summary>
     Public Class NavElement
         Inherits ElementoBarra
 
-        Public Property Caption As String = ""
+        Private sTitulo As String = ""
+
+        Public Property Caption As String
+            Get
+                Return sTitulo
+            End Get
+            Set(value As String)
+                sTitulo = value
+                Avisar()
+            End Set
+        End Property
+
         Public Property Alignment As NavButtonAlignment
         Public Property Padding As Padding
         Public ReadOnly Property ImageOptions As New Utils.ImageOptions

@@ -421,6 +421,9 @@ Namespace XtraEditors
             MyBase.New(props, New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = " "})
             dtp = DirectCast(ctlEditor, DateTimePicker)
             Properties = props
+            ' Mono's drop-down calendar: picking the date already shown raises no ValueChanged nor CloseUp.
+            Dim fiCalendario = GetType(DateTimePicker).GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).FirstOrDefault(Function(f) f.FieldType Is GetType(MonthCalendar))
+            If fiCalendario IsNot Nothing Then AddHandler DirectCast(fiCalendario.GetValue(dtp), MonthCalendar).DateSelected, Sub(s, e) MostrarVacio(False)
         End Sub
 
         Private Sub MostrarVacio(ByVal bValor As Boolean)

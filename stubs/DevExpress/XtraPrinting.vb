@@ -58,8 +58,10 @@ End Namespace
 Namespace XtraPrinting.Preview
 
     ''' <summary>
-    ''' Shows the pages of its DocumentSource (a report) one below the other, read-only; redraws
-    ''' when the report builds its document. Text holds the document's text.
+    ''' Shows the pages of its DocumentSource (a report) one below the other; redraws when the
+    ''' report builds its document. Text holds the document's text. A click on a label editable in
+    ''' the preview drops the items of the editor registered under its EditorName; the one chosen
+    ''' replaces the label's text on the page, so printing and exporting carry it.
     ''' </summary>
     Public Class DocumentViewer
         Inherits ScrollableControl
@@ -69,6 +71,9 @@ Namespace XtraPrinting.Preview
         Private objInforme As XtraReports.UI.XtraReport
         Private objSource As Object
         Private objLetra As New Font(FontFamily.GenericMonospace, XtraReports.UI.XtraReport.TAMAÑO_LETRA)
+        Private WithEvents lstEditor As ListBox
+        Private objLineaEditada As XtraReports.UI.LineaInforme
+        Private objCampoEditado As XtraReports.UI.CampoEditable
         ''' <summary>The last viewer given a document: the one a print button prints when it
         ''' cannot find a viewer on its own form.</summary>
         Friend Shared objUltimo As WeakReference
@@ -101,6 +106,7 @@ Namespace XtraPrinting.Preview
         End Property
 
         Private Sub Informe_DocumentoCambiado(ByVal sender As Object, ByVal e As EventArgs)
+            CerrarEditor()
             Mostrar()
         End Sub
 
@@ -121,6 +127,54 @@ Namespace XtraPrinting.Preview
             End If
             Text = sTexto.ToString()
             Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseClick(ByVal e As MouseEventArgs)
+            MyBase.OnMouseClick(e)
+            CerrarEditor()
+            If objInforme Is Nothing OrElse objInforme.Paginas Is Nothing Then Return
+            Dim nAlto As Integer = CInt(objInforme.AltoPt * ESCALA)
+            Dim nPagina As Integer = (e.Y - AutoScrollPosition.Y - SEPARACION) \ (nAlto + SEPARACION)
+            If nPagina < 0 OrElse nPagina >= objInforme.Paginas.Count Then Return
+            Dim nArriba As Single = SEPARACION + AutoScrollPosition.Y + nPagina * (nAlto + SEPARACION) + objInforme.MargenSuperiorPt * ESCALA
+            Dim nLinea As Integer = CInt(Math.Floor((e.Y - nArriba) / (XtraReports.UI.XtraReport.ALTO_LINEA * ESCALA)))
+            If nLinea < 0 OrElse nLinea >= objInforme.Paginas(nPagina).Count Then Return
+            Dim nIzquierda As Single = SEPARACION + AutoScrollPosition.X + objInforme.MargenIzquierdoPt * ESCALA
+            Dim nColumna As Integer = CInt(Math.Floor((e.X - nIzquierda) / (XtraReports.UI.XtraReport.ANCHO_LETRA * ESCALA)))
+            Dim objLinea = objInforme.Paginas(nPagina)(nLinea)
+            Dim objCampo = objLinea.Campos.FirstOrDefault(Function(c) nColumna >= c.Columna AndAlso nColumna < c.Columna + Math.Max(c.Largo, 1))
+            If objCampo Is Nothing OrElse Not EditingFieldExtensionsWin.Instance.Editores.ContainsKey(objCampo.Editor) Then Return
+            Dim objCombo = TryCast(EditingFieldExtensionsWin.Instance.Editores(objCampo.Editor), XtraEditors.Repository.RepositoryItemComboBox)
+            If objCombo Is Nothing Then Return
+
+            objLineaEditada = objLinea
+            objCampoEditado = objCampo
+            lstEditor = New ListBox With {.IntegralHeight = False, .BackColor = Color.White}
+            For Each objItem As Object In objCombo.Items
+                lstEditor.Items.Add(objItem)
+            Next
+            lstEditor.SetBounds(CInt(nIzquierda + objCampo.Columna * XtraReports.UI.XtraReport.ANCHO_LETRA * ESCALA),
+                CInt(nArriba + (nLinea + 1) * XtraReports.UI.XtraReport.ALTO_LINEA * ESCALA), 160, lstEditor.ItemHeight * lstEditor.Items.Count + 6)
+            Controls.Add(lstEditor)
+            lstEditor.Focus()
+        End Sub
+
+        Private Sub lstEditor_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lstEditor.SelectedIndexChanged
+            If lstEditor.SelectedItem Is Nothing Then Return
+            objLineaEditada.Cambiar(objCampoEditado, Convert.ToString(lstEditor.SelectedItem))
+            CerrarEditor()
+            Mostrar()
+        End Sub
+
+        Private Sub lstEditor_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lstEditor.KeyDown
+            If e.KeyCode = Keys.Escape Then CerrarEditor()
+        End Sub
+
+        Private Sub CerrarEditor()
+            If lstEditor Is Nothing Then Return
+            Dim lst As ListBox = lstEditor
+            lstEditor = Nothing
+            lst.Dispose()
         End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)

@@ -223,15 +223,52 @@ Namespace XtraReports.UI
     End Class
 
     ''' <summary>
-    ''' One line of a printed page.
+    ''' Where the text of a label editable in the preview (EditOptions.Enabled) sits on its line.
+    ''' </summary>
+    Friend Class CampoEditable
+        Public Columna As Integer
+        Public Largo As Integer
+        Public Editor As String
+    End Class
+
+    ''' <summary>
+    ''' One line of a printed page, with the editable labels on it.
     ''' </summary>
     Friend Class LineaInforme
         Public Texto As String
         Public Fondo As Color
+        Public Campos As New List(Of CampoEditable)
 
         Public Sub New(ByVal sTexto As String, ByVal objFondo As Color)
             Texto = sTexto
             Fondo = objFondo
+        End Sub
+
+        ''' <summary>The line with its fields, nColumna characters further right (cut lines, subreports).</summary>
+        Public Sub New(ByVal sTexto As String, ByVal objFondo As Color, ByVal objCampos As IEnumerable(Of CampoEditable), ByVal nColumna As Integer)
+            Me.New(sTexto, objFondo)
+            For Each objCampo As CampoEditable In objCampos
+                If objCampo.Columna + nColumna >= 0 AndAlso objCampo.Columna + nColumna < sTexto.Length Then
+                    Campos.Add(New CampoEditable With {.Columna = objCampo.Columna + nColumna, .Largo = objCampo.Largo, .Editor = objCampo.Editor})
+                End If
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Puts sValor in place of the field's text; what follows keeps its column as far as the
+        ''' blanks before it allow.
+        ''' </summary>
+        Public Sub Cambiar(ByVal objCampo As CampoEditable, ByVal sValor As String)
+            Dim nLargo As Integer = Math.Min(objCampo.Largo, Texto.Length - objCampo.Columna)
+            Dim sResto As String = Texto.Substring(objCampo.Columna + nLargo)
+            Dim nBlancos As Integer = sResto.Length - sResto.TrimStart().Length
+            If sResto <> "" Then sResto = Space(Math.Max(0, nLargo - sValor.Length)) & sResto.Substring(Math.Max(0, Math.Min(sValor.Length - nLargo, nBlancos - 1)))
+            Dim nAntes As Integer = Texto.Length
+            Texto = Texto.Substring(0, objCampo.Columna) & sValor & sResto
+            For Each objOtro As CampoEditable In Campos
+                If objOtro.Columna > objCampo.Columna Then objOtro.Columna += Texto.Length - nAntes
+            Next
+            objCampo.Largo = sValor.Length
         End Sub
     End Class
 
@@ -254,6 +291,8 @@ Namespace XtraReports.UI
         Private nFilaActual As Integer
         Private objPagina As List(Of LineaInforme)
         Private nLibres As Integer
+        ''' <summary>While the report header of page 1 is printed: the page header waits for it.</summary>
+        Private bCabeceraInforme As Boolean
 
         ''' <summary>The pages of the last document built; Nothing until one is built.</summary>
         Friend Paginas As List(Of List(Of LineaInforme))
@@ -345,7 +384,8 @@ Namespace XtraReports.UI
 
         ''' <summary>
         ''' Reads a stored layout (root XtraReportsLayoutSerializer). Each band of the file goes into
-        ''' this report's existing band of the same kind, whose controls it replaces; bands the
+        ''' this report's existing band of the same kind, whose controls it replaces and whose back
+        ''' colour goes back to transparent (the file sets none); bands the
         ''' report lacks are skipped. Labels, subreports and other controls (kept as containers of
         ''' their own controls) keep Name, Text, Tag, TextFormatString, position and bindings.
         ''' A missing or unreadable file throws.
@@ -357,6 +397,7 @@ Namespace XtraReports.UI
 
             For Each objBanda As Band In Bands
                 objBanda.Controls.Clear()
+                objBanda.BackColor = Color.Transparent
             Next
             Dim nodBandas As XmlNode = objXml.DocumentElement.SelectSingleNode("Bands")
             If nodBandas IsNot Nothing Then
@@ -436,12 +477,14 @@ Namespace XtraReports.UI
         ''' <summary>
         ''' Builds the document: the report's BeforePrint, then report header, one detail band per
         ''' data row (its BeforePrint raised with the band as sender), report footer; page header
-        ''' and footer (and margin bands) on every page.
+        ''' and footer (and margin bands) on every page, on page 1 the page header after the report
+        ''' header.
         ''' </summary>
         Public Sub CreateDocument()
             Dim objDocumento As New List(Of List(Of LineaInforme))
             Paginas = objDocumento
             objPagina = Nothing
+            bCabeceraInforme = True
             Recorrer(AddressOf Añadir)
             If objPagina IsNot Nothing Then CerrarPagina()
             If objDocumento.Count = 0 Then objDocumento.Add(New List(Of LineaInforme))
@@ -465,6 +508,10 @@ Namespace XtraReports.UI
             nFilaActual = 0
             If Not LanzarBeforePrint() Then Return
             objDestino(ImprimirBanda(Banda(Of ReportHeaderBand)(), True))
+            If bCabeceraInforme Then
+                bCabeceraInforme = False
+                If objPagina IsNot Nothing AndAlso Paginas.Count = 0 Then objDestino(ImprimirBanda(Banda(Of PageHeaderBand)(), True))
+            End If
             If objTabla Is Nothing Then
                 objDestino(ImprimirBanda(Banda(Of DetailBand)(), True))
             Else
@@ -533,6 +580,7 @@ Namespace XtraReports.UI
             Dim nAncho As Integer = CaracteresPorLinea
             For Each objLinea As LineaInforme In objLineas
                 Dim sResto As String = objLinea.Texto
+                Dim nInicio As Integer = 0
                 Do
                     If objPagina Is Nothing Then NuevaPagina()
                     If nLibres <= 0 Then
@@ -544,8 +592,9 @@ Namespace XtraReports.UI
                         nCorte = sResto.LastIndexOf(" "c, nAncho)
                         If nCorte <= 0 Then nCorte = nAncho
                     End If
-                    objPagina.Add(New LineaInforme(sResto.Substring(0, nCorte).TrimEnd(), objLinea.Fondo))
+                    objPagina.Add(New LineaInforme(sResto.Substring(0, nCorte).TrimEnd(), objLinea.Fondo, objLinea.Campos, -nInicio))
                     nLibres -= 1
+                    nInicio += sResto.Length - sResto.Substring(nCorte).TrimStart().Length
                     sResto = sResto.Substring(nCorte).TrimStart()
                 Loop While sResto <> ""
             Next
@@ -554,7 +603,7 @@ Namespace XtraReports.UI
         Private Sub NuevaPagina()
             objPagina = New List(Of LineaInforme)
             objPagina.AddRange(ImprimirBanda(Banda(Of TopMarginBand)(), True))
-            objPagina.AddRange(ImprimirBanda(Banda(Of PageHeaderBand)(), True))
+            If Not bCabeceraInforme OrElse Paginas.Count > 0 Then objPagina.AddRange(ImprimirBanda(Banda(Of PageHeaderBand)(), True))
             ' Room left once the page footer is kept free.
             Dim nPie As Integer = ImprimirBanda(Banda(Of PageFooterBand)(), False).Count + ImprimirBanda(Banda(Of BottomMarginBand)(), False).Count
             nLibres = Math.Max(1, LineasPorPagina - objPagina.Count - nPie)
@@ -587,6 +636,7 @@ Namespace XtraReports.UI
             Dim objControles As New List(Of Tuple(Of Single, Single, XRControl))
             Recolectar(objBanda, 0, 0, objControles)
             Dim sLinea As New StringBuilder
+            Dim lstCampos As New List(Of CampoEditable)
             Dim bLinea, bSubinformes As Boolean
             Dim nAltura As Single
             Dim objSubLineas As New List(Of LineaInforme)
@@ -595,9 +645,10 @@ Namespace XtraReports.UI
                 ' A new row when the control sits lower than half a line below the current one:
                 ' the row's text goes out, then the lines of the row's subreports.
                 If (bLinea OrElse bSubinformes) AndAlso objElemento.Item1 - nAltura > ALTO_LINEA / PUNTOS / 2 Then
-                    If bLinea Then objLineas.Add(New LineaInforme(sLinea.ToString.TrimEnd(), objBanda.BackColor))
+                    If bLinea Then objLineas.Add(New LineaInforme(sLinea.ToString.TrimEnd(), objBanda.BackColor, lstCampos, 0))
                     objLineas.AddRange(objSubLineas)
                     sLinea.Clear()
+                    lstCampos.Clear()
                     objSubLineas.Clear()
                     bLinea = False
                     bSubinformes = False
@@ -607,7 +658,7 @@ Namespace XtraReports.UI
                     Dim objSub As XtraReport = CType(objControl, XRSubreport).ReportSource
                     If bEventos AndAlso objSub IsNot Nothing Then
                         For Each objLinea As LineaInforme In objSub.LineasSubinforme()
-                            objSubLineas.Add(New LineaInforme("    " & objLinea.Texto, objLinea.Fondo))
+                            objSubLineas.Add(New LineaInforme("    " & objLinea.Texto, objLinea.Fondo, objLinea.Campos, 4))
                         Next
                     End If
                     bSubinformes = True
@@ -618,11 +669,16 @@ Namespace XtraReports.UI
                     ElseIf bLinea Then
                         sLinea.Append("  ")
                     End If
-                    sLinea.Append(If(objControl.TextoImpreso(), "").Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbCr, " "))
+                    Dim sTexto As String = If(objControl.TextoImpreso(), "").Replace(vbCrLf, " ").Replace(vbLf, " ").Replace(vbCr, " ")
+                    Dim objEtiqueta As XRLabel = TryCast(objControl, XRLabel)
+                    If objEtiqueta IsNot Nothing AndAlso objEtiqueta.EditOptions.Enabled Then
+                        lstCampos.Add(New CampoEditable With {.Columna = sLinea.Length, .Largo = sTexto.Length, .Editor = objEtiqueta.EditOptions.EditorName})
+                    End If
+                    sLinea.Append(sTexto)
                     bLinea = True
                 End If
             Next
-            If bLinea Then objLineas.Add(New LineaInforme(sLinea.ToString.TrimEnd(), objBanda.BackColor))
+            If bLinea Then objLineas.Add(New LineaInforme(sLinea.ToString.TrimEnd(), objBanda.BackColor, lstCampos, 0))
             objLineas.AddRange(objSubLineas)
             Return objLineas
         End Function

@@ -2,12 +2,22 @@
 ' batch into its statements. Outside string literals: INFORMATION_SCHEMA.TABLES -> the connection's
 ' temporary view, 0x... -> X'...', type size (MAX) -> (-1). String literals written 'dd/mm/yyyy[ hh:mm[:ss]]'
 ' (DATEFORMAT dmy, as the module writes dates under Spanish settings) -> 'yyyy-mm-dd hh:mm:ss', the
-' form DATETIME values are stored in, so they compare and store as that date.
+' form DATETIME values are stored in, so they compare and store as that date. In CREATE/ALTER TABLE a
+' text column takes the server's default collation (COLLATION, case-insensitive), as on SQL Server.
 Module Traductor
 
     Private ReadOnly rxFecha As New Text.RegularExpressions.Regex("^(\d{1,2})/(\d{1,2})/(\d{4})(?:\s+(\d{1,2}):(\d{2})(?::(\d{2}))?)?$")
 
     Private ReadOnly rxMax As New Text.RegularExpressions.Regex("\G\s*\(\s*MAX\s*\)", Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+    Private ReadOnly rxTamaño As New Text.RegularExpressions.Regex("\G\s*\(\s*\d+\s*\)")
+
+    Private ReadOnly rxTexto As New Text.RegularExpressions.Regex("^N?(VAR)?CHAR$|^N?TEXT$", Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+    Private ReadOnly rxTabla As New Text.RegularExpressions.Regex("\b(CREATE|ALTER)\s+TABLE\b", Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+    ''' <summary>SQL Server's default collation: compares text ignoring case, not accents.</summary>
+    Public Const COLLATION As String = "SQL_Latin1_General_CP1_CI_AS"
 
     Public Function Sentencias(sSql As String) As List(Of String)
         Dim lstSentencias As New List(Of String)
@@ -67,6 +77,11 @@ Module Traductor
                 ElseIf rxMax.Match(sSql, j).Success Then
                     sb.Append(sPalabra).Append("(-1)")
                     j += rxMax.Match(sSql, j).Length
+                    If rxTexto.IsMatch(sPalabra) AndAlso rxTabla.IsMatch(sb.ToString()) Then sb.Append(" COLLATE " & COLLATION)
+                ElseIf rxTexto.IsMatch(sPalabra) AndAlso rxTabla.IsMatch(sb.ToString()) Then
+                    Dim sTamaño As String = rxTamaño.Match(sSql, j).Value
+                    sb.Append(sPalabra).Append(sTamaño).Append(" COLLATE " & COLLATION)
+                    j += sTamaño.Length
                 Else
                     sb.Append(sPalabra)
                 End If
