@@ -191,6 +191,12 @@ Public MustInherit Class Prueba
         Return CType(obj.GetType().GetProperty(sNombre, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(obj), T)
     End Function
 
+    ''' <summary>Pulsa, como la persona, el botón con título sTitulo del panel de navegación (falla si no se ve).</summary>
+    Protected Shared Sub PulsarBoton(ByVal pane As DevExpress.XtraBars.Navigation.TileNavPane, ByVal sTitulo As String)
+        Dim btn As Button = pane.Controls.OfType(Of Button).Single(Function(b) b.Text = sTitulo AndAlso b.Visible)
+        btn.PerformClick()
+    End Sub
+
     ''' <summary>Para pulsar un manejador: (sender, e) vacíos.</summary>
     Protected Shared Sub Pulsar(ByVal frm As Object, ByVal sManejador As String)
         Llamar(frm, sManejador, Nothing, Nothing)

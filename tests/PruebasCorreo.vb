@@ -114,6 +114,10 @@ Public Class PruebasCorreo
         Assert.Equal("Atención:|Alfa Eléctrica||Le enviamos|Presupuesto de Venta Nº: P-0001||Atentamente|Ana|Ventas|Pruebas S.L.",
                      frm.richEditMensaje.RichEditControl1.Text.Replace(vbCr, "").TrimEnd(CChar(vbLf)).Replace(vbLf, "|"))
         frm.Close()
+        ' Una factura de un evento CRM lleva en el asunto el nombre del evento.
+        frm = AbrirCorreo("FacClientes", "F-0002", 1)
+        Assert.Equal("Factura de Venta Nº F-0002 - Visita nave Alfa", frm.txtAsunto.Text)
+        frm.Close()
 
         objFunciones.UsuarioNum = 2
         objFunciones.Usuario = "Luis"

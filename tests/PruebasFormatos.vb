@@ -56,6 +56,8 @@ Public Class PruebasFormatos
         Assert.Contains("FACTURA B", sCambiado)
         Assert.Equal(nTrabajos + 1, Trabajos().Count)
         Assert.Contains("FACTURA B", PaginasPdf(Trabajos().Last())(0))
+        ' Factura B no es cebra: no hereda el color que Factura A dejó en la banda de detalle.
+        Assert.Equal({"0 0 0 rg"}, Text.RegularExpressions.Regex.Matches(ContenidoPdf(Trabajos().Last())(0), "[\d.]+ [\d.]+ [\d.]+ rg").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Value).Distinct())
         Assert.True(CBool(Valor("SELECT bolImpresa FROM FacClientes WHERE strNumFactura='F-0002'")))
     End Sub
 
@@ -117,19 +119,40 @@ Public Class PruebasFormatos
         Assert.Equal(nEnviados + 1, Marcas("bolEnviado"))
     End Sub
 
-    ''' <summary>Vista previa de un listado, como la pide frmInformesList: el texto del visor.</summary>
-    Private Function Listado(ByVal sInforme As String, ByVal sWhere As String, Optional ByVal sFiltro As String = "") As String
+    ''' <summary>Vista previa de un listado, como la pide frmInformesList: el texto del visor (luego, accion en él).</summary>
+    Private Function Listado(ByVal sInforme As String, ByVal sWhere As String, Optional ByVal sFiltro As String = "", Optional ByVal accion As Action(Of frmVisorInfoNew) = Nothing) As String
         Dim sDocumento As String = Nothing
-        AlAbrir(Of frmVisorInfoNew)(Sub(v) sDocumento = v.DocumentViewer1.Text)
+        AlAbrir(Of frmVisorInfoNew)(Sub(v)
+                                        sDocumento = v.DocumentViewer1.Text
+                                        If accion IsNot Nothing Then accion(v)
+                                    End Sub)
         Dim frm As frmVisorInfoNew = Visor("Rutas", sWhere)
         frm.sFiltro = sFiltro
         frm.MuestraInformes(sInforme)
         Return sDocumento
     End Function
 
+    ''' <summary>Un clic del ratón en el visor sobre sTexto de la primera página (a 96 ppp).</summary>
+    Private Shared Sub ClicEnTexto(ByVal visor As DevExpress.XtraPrinting.Preview.DocumentViewer, ByVal sTexto As String)
+        Dim lstLineas As List(Of String) = visor.Text.Split(vbFormFeed)(0).Split(CChar(vbLf)).ToList()
+        Dim nLinea As Integer = lstLineas.FindIndex(Function(s) s.Contains(sTexto))
+        Dim objMargenes = CType(visor.DocumentSource, DevExpress.XtraReports.UI.XtraReport).Margins
+        Dim nX As Double = 20 + objMargenes.Left * 0.96 + (lstLineas(nLinea).IndexOf(sTexto) + 0.5) * 5.4 * 96 / 72
+        Dim nY As Double = 20 + objMargenes.Top * 0.96 + (nLinea + 0.5) * 12 * 96 / 72
+        Llamar(visor, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, CInt(nX), CInt(nY), 0))
+    End Sub
+
     <Fact>
     Public Sub Trabajo4_SubinformeFiltroFirmaYCeros()
-        Dim sDocumento As String = Listado("Hojas de ruta", "WHERE HojasRuta.strNumHojaRuta='HR-1'", "Hoja igual a HR-1")
+        Dim sFirmado As String = Nothing
+        Dim nTrabajos As Integer = Trabajos().Count
+        Dim sDocumento As String = Listado("Hojas de ruta", "WHERE HojasRuta.strNumHojaRuta='HR-1'", "Hoja igual a HR-1",
+                                           Sub(v)
+                                               ClicEnTexto(v.DocumentViewer1, "Firma")
+                                               v.DocumentViewer1.Controls.OfType(Of ListBox).Single().SelectedItem = "Firma 2"
+                                               sFirmado = v.DocumentViewer1.Text
+                                               v.PrintPreviewBarItem7.PerformClick()
+                                           End Sub)
 
         Assert.Contains("Hoja igual a HR-1", sDocumento)
         Assert.Contains("Parada Norte", sDocumento)
@@ -137,10 +160,10 @@ Public Class PruebasFormatos
         Assert.DoesNotContain("Parada Este", sDocumento)
         Assert.Matches("HR-1 +12,50\n", sDocumento)
 
-        Dim lblFirma As DevExpress.XtraReports.UI.XRLabel = modInformes.report.CabeceraInforme.Controls.Cast(Of Object).OfType(Of DevExpress.XtraReports.UI.XRLabel).Single(Function(c) c.Name = "lblFirma")
-        Assert.True(lblFirma.EditOptions.Enabled)
-        Dim objEditor = DevExpress.XtraPrinting.Preview.EditingFieldExtensionsWin.Instance.Editores(lblFirma.EditOptions.EditorName)
-        Assert.Equal({"Firma 1", "Firma 2", "Firma 3", "Firma 4"}, CType(objEditor, DevExpress.XtraEditors.Repository.RepositoryItemComboBox).Items.Cast(Of Object).Select(Function(o) o.ToString()))
+        ' lblFirma se elige en la vista previa entre las firmas del editor, y se imprime así.
+        Assert.Matches("(?m)^Firma 2$", sFirmado)
+        Assert.Equal(nTrabajos + 1, Trabajos().Count)
+        Assert.Contains("Firma 2", PaginasPdf(Trabajos().Last())(0))
     End Sub
 
     <Fact>

@@ -39,6 +39,13 @@ Public Class PruebasListados
         Pulsar(frm, "cmdAgregarAFiltro_Click")
     End Sub
 
+    ''' <summary>Elige dt en el calendario desplegable del editor de fecha, como un clic en su día.</summary>
+    Private Shared Sub ElegirEnCalendario(ByVal fecha As DevExpress.XtraEditors.DateEdit, ByVal dt As Date)
+        Dim dtp As DateTimePicker = fecha.Controls.OfType(Of DateTimePicker).Single()
+        Dim mc As MonthCalendar = GetType(DateTimePicker).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Select(Function(f) f.GetValue(dtp)).OfType(Of MonthCalendar).Single()
+        Llamar(mc, "OnDateSelected", New DateRangeEventArgs(dt, dt))
+    End Sub
+
     Private Shared Function Lineas(ByVal lst As ListBox) As List(Of String)
         Return lst.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList()
     End Function
@@ -72,8 +79,8 @@ Public Class PruebasListados
 
         Dim sDocumento As String = VistaPrevia(frm)
 
-        Assert.Contains("LISTADO DE CLIENTES", sDocumento)
-        Assert.Contains("Población igual a Valencia   además  Riesgo mayor que 100", sDocumento)
+        ' En la página 1 la cabecera del informe (título y filtro) va antes que la de página.
+        Assert.Equal({"LISTADO DE CLIENTES", "Población igual a Valencia   además  Riesgo mayor que 100", "NOMBRE"}, sDocumento.Split(CChar(vbLf)).Take(3))
         Assert.True(sDocumento.IndexOf("Alfa Eléctrica") < sDocumento.IndexOf("Gamma Reformas"))
         Assert.Contains("1.000,50", sDocumento)
         Assert.DoesNotContain("Beta Obras", sDocumento)
@@ -106,6 +113,21 @@ Public Class PruebasListados
     End Sub
 
     <Fact>
+    Public Sub Filtro_TextoSinDistinguirMayusculasComoSqlServer()
+        Dim frm As frmInformesList = AbrirListado()
+        Pulsar(frm, "btnNuevoFiltro_ElementClick")
+        Condicion(frm, "Población", " igual a ", "valencia")
+        Condicion(frm, "Nombre", " entre ", "a", "c", nCriterio:=1)
+        frm.cboCampoOrdena.SelectedIndex = frm.cboCampoOrdena.Properties.Items.IndexOf("Nombre")
+
+        Dim sDocumento As String = VistaPrevia(frm)
+        Dim nPosiciones = {"Alfa Eléctrica", "bar Centro", "Beta Obras", "Gamma Reformas"}.Select(Function(s) sDocumento.IndexOf(s)).ToList()
+        Assert.DoesNotContain(-1, nPosiciones)
+        Assert.Equal(nPosiciones.OrderBy(Function(n) n), nPosiciones)
+        Assert.DoesNotContain("Brien", sDocumento)
+    End Sub
+
+    <Fact>
     Public Sub Filtro_NumerosRechazaLoQueNoEsNumero()
         Dim frm As frmInformesList = AbrirListado()
         Pulsar(frm, "btnNuevoFiltro_ElementClick")
@@ -127,14 +149,20 @@ Public Class PruebasListados
     Public Sub Filtro_FechasYSiNoFiltranLasFilas()
         Dim frm As frmInformesList = AbrirListado()
         Pulsar(frm, "btnNuevoFiltro_ElementClick")
+        ' Hoy en el calendario es la fecha que el editor ya tenía detrás: también cuenta como elegida.
+        frm.cboCampos.SelectedIndex = frm.cboCampos.Properties.Items.IndexOf("Alta")
+        frm.cboOperadores.SelectedIndex = frm.cboOperadores.Properties.Items.IndexOf(" menor o igual que ")
+        ElegirEnCalendario(frm.Fecha1, Today)
+        Pulsar(frm, "cmdAgregarAFiltro_Click")
         Condicion(frm, "Alta", " mayor que ", #1/1/2021#)
         Condicion(frm, "Alta", " entre ", #1/1/2021#, #12/31/2022#)
         Condicion(frm, "Baja", " igual a ", True)
 
-        Assert.Equal({"Clientes.dtmFechaAlta >'01/01/2021'",
+        Assert.Equal({"Clientes.dtmFechaAlta <='" & Today.ToString("dd/MM/yyyy") & "'",
+                      " AND Clientes.dtmFechaAlta >'01/01/2021'",
                       " AND Clientes.dtmFechaAlta BETWEEN '01/01/2021' AND '31/12/2022'",
                       " AND Clientes.bolBaja=1"}, Lineas(frm.lstSql))
-        Assert.Equal("  además  Baja igual a Si", Lineas(frm.lstFrase)(2))
+        Assert.Equal("  además  Baja igual a Si", Lineas(frm.lstFrase)(3))
 
         Dim sDocumento As String = VistaPrevia(frm)
         Assert.Contains("Beta Obras", sDocumento)

@@ -24,6 +24,11 @@ Public Class PruebasMantenimiento
         Return sRuta & "/"
     End Function
 
+    ''' <summary>La persona sale del campo: el control interior del editor pierde el foco.</summary>
+    Private Shared Sub Salir(ByVal ctl As Control)
+        Llamar(ctl.Controls.OfType(Of TextBox).Single(), "OnLostFocus", EventArgs.Empty)
+    End Sub
+
     ''' <summary>Lo guardado de un informe que viaja en sus .axs/.rep.</summary>
     Private Shared Function Guardado(ByVal sInforme As String) As List(Of String)
         Dim lstFilas As List(Of String) = Filas("SELECT sNombreReport, sDescripcion, sSql, sGroupBy, sOrderBy, sGrupo, bFormato, sTodoEntero FROM InformesNew WHERE sNombreReport='" & sInforme & "'")
@@ -44,7 +49,7 @@ Public Class PruebasMantenimiento
         Assert.Equal(1, v.RowCount)
         v.SetRowCellValue(0, "sDescripcion", "Informe para abrir")
         v.SetRowCellValue(0, "bNoVerPrecios", True)
-        Assert.Equal({"Informe para abrir|True"}, Filas("SELECT sDescripcion, bNoVerPrecios FROM InformesNew WHERE sNombreReport='Abrir uno'"))
+        Assert.Equal({"Informe para abrir|1"}, Filas("SELECT sDescripcion, CAST(bNoVerPrecios AS INT) FROM InformesNew WHERE sNombreReport='Abrir uno'"))
 
         v.FocusedRowHandle = 0
         Pulsar(frm, "BandedGridView1_DoubleClick")
@@ -68,30 +73,50 @@ Public Class PruebasMantenimiento
         Assert.Equal(ChrW(0), eTecla.KeyChar)
         Assert.Equal("Esta en modo consulta. No se permiten modificaciones.", objMensajes.lstMensajes.Single())
 
-        Pulsar(frm, "cmdNuevo_Click")
+        ' Tras ver una fila y cancelar, Nuevo deja elegir tabla y campo, y un campo nuevo no avisa.
+        Pulsar(frm, "BandedGridView1_DoubleClick")
+        frm.cmdCancelar.PerformClick()
+        frm.cmdNuevo.PerformClick()
         eTecla = New KeyPressEventArgs("x"c)
         Llamar(frm, "frmClasificar_KeyPress", frm, eTecla)
         Assert.Equal("x"c, eTecla.KeyChar)
-        frm.cboTablaCampo.Text = "Proveedores"
-        frm.cboDataField.SelectedIndex = 1
-        frm.txtNombreCampo.Text = "Población"
-        Pulsar(frm, "cmdValidar_Click")
+        Assert.True(frm.cboTablaCampo.Enabled AndAlso frm.cboDataField.Enabled)
         Const CLASI As String = "SELECT IdInforme, NombreInforme, TablaCampo, CampoReal, CampoAlias, TipoCampo FROM InformesClasi WHERE NombreInforme='Listado proveedores' ORDER BY IdInforme"
-        Assert.Equal({"Listado proveedoresstrNombre|Listado proveedores|Proveedores|strNombre|Nombre|202",
+        ' Dos campos seguidos en la misma apertura; salir del alias busca la clave que se da de alta.
+        For Each sCampo In {"strPoblacion|Población", "strEmail|Correo"}
+            frm.cboTablaCampo.Text = "Proveedores"
+            frm.cboDataField.SelectedIndex = frm.cboDataField.Properties.Items.IndexOf(sCampo.Split("|"c)(0))
+            frm.txtNombreCampo.Text = sCampo.Split("|"c)(1)
+            Salir(frm.txtNombreCampo)
+            frm.cmdValidar.PerformClick()
+            Assert.True(frm.cmdValidar.Visible AndAlso frm.cmdCancelar.Visible)
+        Next
+        Assert.Equal({"Listado proveedoresstrEmail|Listado proveedores|Proveedores|strEmail|Correo|202",
+                      "Listado proveedoresstrNombre|Listado proveedores|Proveedores|strNombre|Nombre|202",
                       "Listado proveedoresstrPoblacion|Listado proveedores|Proveedores|strPoblacion|Población|202"}, Filas(CLASI))
-        Assert.Equal(2, frm.BandedGridView1.RowCount)
+        Assert.Equal(3, frm.BandedGridView1.RowCount)
+        Assert.Single(objMensajes.lstMensajes)
+
+        frm.cboDataField.SelectedIndex = frm.cboDataField.Properties.Items.IndexOf("strNombre")
+        Salir(frm.txtNombreCampo)
+        Assert.Equal("El código ya existe.", objMensajes.lstMensajes.Last())
+        frm.cmdCancelar.PerformClick()
+        Assert.True(frm.cmdNuevo.Visible)
+        Assert.False(frm.cmdValidar.Visible)
 
         frm.BandedGridView1.FocusedRowHandle = Fila(frm.BandedGridView1, "IdInforme", "Listado proveedoresstrPoblacion")
         Pulsar(frm, "BandedGridView1_DoubleClick")
         Assert.Equal("Población", frm.txtNombreCampo.Text)
-        Pulsar(frm, "cmdEditar_Click")
+        frm.cmdEditar.PerformClick()
         frm.txtNombreCampo.Text = "Localidad"
-        Pulsar(frm, "cmdValidar_Click")
-        Assert.Equal("Listado proveedoresstrPoblacion|Listado proveedores|Proveedores|strPoblacion|Localidad|202", Filas(CLASI)(1))
+        frm.cmdValidar.PerformClick()
+        Assert.Equal("Listado proveedoresstrPoblacion|Listado proveedores|Proveedores|strPoblacion|Localidad|202", Filas(CLASI)(2))
 
-        frm.BandedGridView1.FocusedRowHandle = Fila(frm.BandedGridView1, "IdInforme", "Listado proveedoresstrPoblacion")
-        Pulsar(frm, "BandedGridView1_DoubleClick")
-        Pulsar(frm, "cmdEliminar_Click")
+        For Each sId In {"Listado proveedoresstrPoblacion", "Listado proveedoresstrEmail"}
+            frm.BandedGridView1.FocusedRowHandle = Fila(frm.BandedGridView1, "IdInforme", sId)
+            Pulsar(frm, "BandedGridView1_DoubleClick")
+            frm.cmdEliminar.PerformClick()
+        Next
         Assert.Equal({"Listado proveedoresstrNombre|Listado proveedores|Proveedores|strNombre|Nombre|202"}, Filas(CLASI))
         Assert.Equal(1, frm.BandedGridView1.RowCount)
     End Sub
@@ -105,11 +130,11 @@ Public Class PruebasMantenimiento
         Const BORRABLES As String = "SELECT sNombreReport FROM InformesNew WHERE sGrupo='Borrables' ORDER BY sNombreReport"
 
         objMensajes.colRespuestas.Enqueue(MsgBoxResult.No)
-        Pulsar(frm, "nbEliminar_ElementClick")
+        PulsarBoton(frm.TileNavPane1, "Eliminar")
         Assert.Equal({"Borrar dos", "Borrar tres", "Borrar uno"}, Filas(BORRABLES))
 
         objMensajes.colRespuestas.Enqueue(MsgBoxResult.Yes)
-        Pulsar(frm, "nbEliminar_ElementClick")
+        PulsarBoton(frm.TileNavPane1, "Eliminar")
         Assert.Equal({"Borrar dos"}, Filas(BORRABLES))
         Assert.Equal(CInt(Valor("SELECT COUNT(*) FROM InformesNew")), v.RowCount)
         Assert.Equal({"¿Desea Eliminar los Informes Seleccionados?", "¿Desea Eliminar los Informes Seleccionados?"}, objMensajes.lstMensajes)
@@ -123,7 +148,7 @@ Public Class PruebasMantenimiento
         v.SetRowCellValue(Fila(v, "sNombreReport", "Exportable"), "bolSelected", True)
         v.SetRowCellValue(Fila(v, "sNombreReport", "Listado proveedores"), "bolSelected", True)
         Escribir(sCarpeta & "cualquiera.axs")
-        Pulsar(frm, "nbExportar_ElementClick")
+        PulsarBoton(frm.TileNavPane1, "Exportar")
 
         Assert.Equal({"Exportable.axs", "Exportable.rep", "Listado proveedores.axs", "Listado proveedores.rep"}, Directory.GetFiles(sCarpeta).Select(Function(s) Path.GetFileName(s)).OrderBy(Function(s) s))
         Assert.Equal(CStr(Valor("SELECT sTodoEntero FROM InformesNew WHERE sNombreReport='Exportable'")), File.ReadAllText(sCarpeta & "Exportable.rep").Trim())
@@ -147,12 +172,11 @@ Public Class PruebasMantenimiento
 
         Dim frm As frmImportaInfo = Mostrar(New frmImportaInfo)
         Escribir(sCarpeta & "Importable.axs")
-        Pulsar(frm, "nbRuta_ElementClick")
+        PulsarBoton(frm.TileNavPane1, "Ruta")
         Dim lstFicheros As CheckedListBox = Privado(Of CheckedListBox)(frm, "lstFiles")
         Assert.Equal({"Importable.axs", "Listado proveedores.axs"}, lstFicheros.Items.Cast(Of Object).Select(Function(o) o.ToString()).OrderBy(Function(s) s))
-        Assert.True(frm.nbImportar.Visible)
         lstFicheros.SetItemChecked(lstFicheros.Items.IndexOf("Importable.axs"), True)
-        Pulsar(frm, "nbImportar_ElementClick")
+        PulsarBoton(frm.TileNavPane1, "Importar")
 
         Assert.Equal(lstAntes, Guardado("Importable"))
         Assert.Equal(1L, CLng(Valor("SELECT COUNT(*) FROM InformesNew WHERE sNombreReport='Listado proveedores'")))
@@ -170,6 +194,12 @@ Public Class PruebasMantenimiento
         Importar("Ida y vuelta.axs")
         Assert.Equal(lstAntes, Guardado("Exportable"))
         Assert.Empty(objMensajes.lstMensajes)
+        ' bFormato vuelve como 1 (BIT), así que el visor lo sigue ofreciendo entre los formatos del grupo.
+        Dim lstFormatos As List(Of String) = Nothing
+        AlAbrir(Of frmVisorInfoNew)(Sub(v) lstFormatos = CType(v.slueFormatos.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("sNombreReport"))).ToList())
+        Dim frmVisor As New frmVisorInfoNew With {.sGrupo = "Varios", .sWhere = "", .sNumDoc = "", .sOrden = ""}
+        frmVisor.MuestraFormato("Exportable", False, "Varios")
+        Assert.Equal({"Exportable"}, lstFormatos)
     End Sub
 
     <Fact>

@@ -429,6 +429,7 @@ Namespace XtraEditors
         Private Sub MostrarVacio(ByVal bValor As Boolean)
             bVacio = bValor
             dtp.CustomFormat = If(bValor, " ", Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern)
+            dtp.Invalidate()
         End Sub
 
         Private Sub dtp_ValueChanged(sender As Object, e As EventArgs) Handles dtp.ValueChanged, dtp.CloseUp
