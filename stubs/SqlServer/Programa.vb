@@ -69,14 +69,14 @@ Module Programa
                         End Try
                     End Using
                 Next
-                If sScript = sEsquema Then CrearDisparadoresBit(objCn)
+                CrearDisparadoresBit(objCn)
             Next
         End Using
         File.Move(sTemporal, sFicheroDb)
     End Sub
 
     ' A BIT column holds 0, 1 or NULL, as on SQL Server: any other value written is turned into 1
-    ' ('false' and 0 into 0) right after each INSERT or UPDATE.
+    ' ('false' and 0 into 0) right after each INSERT or UPDATE. Run after each script, for its tables.
     Private Sub CrearDisparadoresBit(objCn As Microsoft.Data.Sqlite.SqliteConnection)
         Dim lstColumnas As New List(Of String())
         Using objCmd = objCn.CreateCommand()
@@ -90,7 +90,7 @@ Module Programa
         For Each sColumna In lstColumnas
             For Each sSuceso In {"INSERT", "UPDATE OF [" & sColumna(1) & "]"}
                 Using objCmd = objCn.CreateCommand()
-                    objCmd.CommandText = String.Format("CREATE TRIGGER [bit_{0}_{1}_{2}] AFTER {3} ON [{0}] WHEN NEW.[{1}] NOT IN (0, 1) BEGIN " &
+                    objCmd.CommandText = String.Format("CREATE TRIGGER IF NOT EXISTS [bit_{0}_{1}_{2}] AFTER {3} ON [{0}] WHEN NEW.[{1}] NOT IN (0, 1) BEGIN " &
                         "UPDATE [{0}] SET [{1}] = CASE WHEN NEW.[{1}] = 0 OR lower(NEW.[{1}]) = 'false' THEN 0 ELSE 1 END WHERE rowid = NEW.rowid; END",
                         sColumna(0), sColumna(1), sSuceso.Substring(0, 6), sSuceso)
                     objCmd.ExecuteNonQuery()
