@@ -202,6 +202,21 @@ Public MustInherit Class Prueba
         Llamar(frm, sManejador, Nothing, Nothing)
     End Sub
 
+    ''' <summary>El visor como lo prepara el ERP para un documento.</summary>
+    Protected Shared Function Visor(ByVal sGrupo As String, ByVal sWhere As String, Optional ByVal sNumDoc As String = "") As frmVisorInfoNew
+        Dim frm As New frmVisorInfoNew
+        frm.sGrupo = sGrupo
+        frm.sWhere = sWhere
+        frm.sNumDoc = sNumDoc
+        frm.sOrden = ""
+        Return frm
+    End Function
+
+    ''' <summary>Los formatos que ofrece el combo "Formatos" del visor.</summary>
+    Protected Shared Function Formatos(ByVal v As frmVisorInfoNew) As List(Of String)
+        Return CType(v.slueFormatos.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("sNombreReport"))).ToList()
+    End Function
+
     Protected Shared Function Valor(ByVal sSql As String) As Object
         Return objFunciones.LlenarDataTable(sSql, False, Nothing).Rows(0)(0)
     End Function

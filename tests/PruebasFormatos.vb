@@ -7,16 +7,6 @@ Public Class PruebasFormatos
 
     Private Const FACTURAS As String = "Factura de Ventas"
 
-    ''' <summary>El visor como lo prepara el ERP para un documento.</summary>
-    Private Shared Function Visor(ByVal sGrupo As String, ByVal sWhere As String, Optional ByVal sNumDoc As String = "") As frmVisorInfoNew
-        Dim frm As New frmVisorInfoNew
-        frm.sGrupo = sGrupo
-        frm.sWhere = sWhere
-        frm.sNumDoc = sNumDoc
-        frm.sOrden = ""
-        Return frm
-    End Function
-
     ''' <summary>Imprime directamente el formato y devuelve el texto del trabajo impreso.</summary>
     Private Shared Function ImprimirDirecto(ByVal sFormato As String, ByVal sWhere As String) As String
         Dim nTrabajos As Integer = Trabajos().Count
@@ -41,7 +31,7 @@ Public Class PruebasFormatos
         Dim lstFormatos As List(Of String) = Nothing
         AlAbrir(Of frmVisorInfoNew)(Sub(v)
                                         sPrimero = v.DocumentViewer1.Text
-                                        lstFormatos = CType(v.slueFormatos.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("sNombreReport"))).ToList()
+                                        lstFormatos = Formatos(v)
                                         v.beiFormatos.EditValue = "Factura B"
                                         sCambiado = v.DocumentViewer1.Text
                                         v.PrintPreviewBarItem7.PerformClick()
@@ -89,7 +79,7 @@ Public Class PruebasFormatos
         objConfiguracion.struConfiUsuarios.bNoVerPrecios = True
         Assert.Contains("FACTURA A", ImprimirDirecto("Factura Precios", "WHERE FacClientes.strNumFactura='F-0002'"))
         Dim lstFormatos As List(Of String) = Nothing
-        AlAbrir(Of frmVisorInfoNew)(Sub(v) lstFormatos = CType(v.slueFormatos.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("sNombreReport"))).ToList())
+        AlAbrir(Of frmVisorInfoNew)(Sub(v) lstFormatos = Formatos(v))
         Visor(FACTURAS, "WHERE FacClientes.strNumFactura='F-0002'").MuestraFormato("Factura B", False, FACTURAS)
         Assert.Equal({"Factura A", "Factura B"}, lstFormatos)
     End Sub

@@ -196,9 +196,8 @@ Public Class PruebasMantenimiento
         Assert.Empty(objMensajes.lstMensajes)
         ' bFormato vuelve como 1 (BIT), así que el visor lo sigue ofreciendo entre los formatos del grupo.
         Dim lstFormatos As List(Of String) = Nothing
-        AlAbrir(Of frmVisorInfoNew)(Sub(v) lstFormatos = CType(v.slueFormatos.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("sNombreReport"))).ToList())
-        Dim frmVisor As New frmVisorInfoNew With {.sGrupo = "Varios", .sWhere = "", .sNumDoc = "", .sOrden = ""}
-        frmVisor.MuestraFormato("Exportable", False, "Varios")
+        AlAbrir(Of frmVisorInfoNew)(Sub(v) lstFormatos = Formatos(v))
+        Visor("Varios", "").MuestraFormato("Exportable", False, "Varios")
         Assert.Equal({"Exportable"}, lstFormatos)
     End Sub
 

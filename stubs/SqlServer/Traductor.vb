@@ -10,7 +10,7 @@ Module Traductor
 
     Private ReadOnly rxMax As New Text.RegularExpressions.Regex("\G\s*\(\s*MAX\s*\)", Text.RegularExpressions.RegexOptions.IgnoreCase)
 
-    Private ReadOnly rxTamaño As New Text.RegularExpressions.Regex("\G\s*\(\s*\d+\s*\)")
+    Private ReadOnly rxTamaño As New Text.RegularExpressions.Regex("\G\s*\(\s*(\d+|MAX)\s*\)", Text.RegularExpressions.RegexOptions.IgnoreCase)
 
     Private ReadOnly rxTexto As New Text.RegularExpressions.Regex("^N?(VAR)?CHAR$|^N?TEXT$", Text.RegularExpressions.RegexOptions.IgnoreCase)
 
@@ -74,14 +74,13 @@ Module Traductor
                 If String.Compare(sPalabra, "INFORMATION_SCHEMA", True) = 0 AndAlso String.Compare(Mid(sSql, j + 1, 7), ".TABLES", True) = 0 Then
                     sb.Append("INFORMATION_SCHEMA_TABLES")
                     j += 7
+                ElseIf rxTexto.IsMatch(sPalabra) AndAlso rxTabla.IsMatch(sb.ToString()) Then
+                    Dim sTamaño As String = rxTamaño.Match(sSql, j).Value
+                    sb.Append(sPalabra).Append(If(rxMax.IsMatch(sTamaño), "(-1)", sTamaño)).Append(" COLLATE " & COLLATION)
+                    j += sTamaño.Length
                 ElseIf rxMax.Match(sSql, j).Success Then
                     sb.Append(sPalabra).Append("(-1)")
                     j += rxMax.Match(sSql, j).Length
-                    If rxTexto.IsMatch(sPalabra) AndAlso rxTabla.IsMatch(sb.ToString()) Then sb.Append(" COLLATE " & COLLATION)
-                ElseIf rxTexto.IsMatch(sPalabra) AndAlso rxTabla.IsMatch(sb.ToString()) Then
-                    Dim sTamaño As String = rxTamaño.Match(sSql, j).Value
-                    sb.Append(sPalabra).Append(sTamaño).Append(" COLLATE " & COLLATION)
-                    j += sTamaño.Length
                 Else
                     sb.Append(sPalabra)
                 End If
