@@ -135,6 +135,7 @@ Public Class frmClasificar
             objMsgBoxVoz.Show("El código no existe.", False, False, False, "", "")
             cboTablaCampo.Focus()
             Cancelar()
+            Exit Sub
         End If
         sModo = "EDITAR"
         Me.Text = mMeCaption & " (Editar)"

@@ -80,9 +80,9 @@ Public Class frmEnviarEmail
         Try
             ' FileMode.Create replaces a file of the same name, so sending the same document again
             ' overwrites the earlier PDF. An export error is only shown and Load carries on.
-            Dim fs As New System.IO.FileStream(sRutaCompletaPdf, System.IO.FileMode.Create)
-            report.ExportToPdf(fs)
-            fs.Close()
+            Using fs As New System.IO.FileStream(sRutaCompletaPdf, System.IO.FileMode.Create)
+                report.ExportToPdf(fs)
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -117,9 +117,9 @@ Public Class frmEnviarEmail
                         ' Each clause file is attached only after its export succeeds. A failure
                         ' is reported and the loop moves on to the next clause.
                         Try
-                            Dim fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
-                            report.ExportToPdf(fs)
-                            fs.Close()
+                            Using fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
+                                report.ExportToPdf(fs)
+                            End Using
                             objEnviarEmails.AdjuntarArchivo(sNombreFichero)
                         Catch ex As Exception
                             objMsgBoxVoz.Show(ex.Message, False, False, False, "", "")
@@ -140,9 +140,9 @@ Public Class frmEnviarEmail
                         Dim sNombreFichero As String
                         sNombreFichero = objConfiguracion.struConfiUsuarios.RutaPDF & "\" & rowClausulas("strClausulaProve") & " " & objInformes.struDatosEnvioEmail.sNumDoc & ".pdf"
                         Try
-                            Dim fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
-                            report.ExportToPdf(fs)
-                            fs.Close()
+                            Using fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
+                                report.ExportToPdf(fs)
+                            End Using
                             objEnviarEmails.AdjuntarArchivo(sNombreFichero)
                         Catch ex As Exception
                             objMsgBoxVoz.Show(ex.Message, False, False, False, "", "")
@@ -337,7 +337,7 @@ Public Class frmEnviarEmail
                     End If
                 Case "PreProveedores"
                     sTitulo = objFunciones.QuitarNulo(rowTitulosHtml("strPresupuesto")) & " " & objFunciones.QuitarNulo(rowTitulosHtml("strDeCompra"))
-                    If sTitulo = "" Then sTitulo = "Presupuesto Compra"
+                    If sTitulo = " " Then sTitulo = "Presupuesto Compra"
                     sCliProve = objFunciones.Vinculo("PreProveedores", "strNomProve", "strNumPresupuesto", sNumDoc, NumTipoDato.Texto, NumTipoDato.Texto, "", False, Nothing)
                 Case "PedClientes"
                     If bAlquiler Then
@@ -373,7 +373,7 @@ Public Class frmEnviarEmail
                         If sTitulo = " " Then sTitulo = "Albarán Alquiler"
                     Else
                         sTitulo = objFunciones.QuitarNulo(rowTitulosHtml("strAlbaran")) & " " & objFunciones.QuitarNulo(rowTitulosHtml("strDeCompra"))
-                        If sTitulo = " " Then sTitulo = "Albarán Venta"
+                        If sTitulo = " " Then sTitulo = "Albarán Compra"
                     End If
                     sCliProve = objFunciones.Vinculo("AlbProveedores", "strNomProve", "strNumAlbaran", sNumDoc, NumTipoDato.Texto, NumTipoDato.Texto, "", False, Nothing)
                 Case "FacClientes"
@@ -561,13 +561,19 @@ Public Class frmEnviarEmail
     ''' <summary>
     ''' Moves the exported PDF to C:\temp\DocumentoFinal.pdf, then rebuilds sPdfResultado as header
     ''' pages, document pages and footer pages, and deletes the temporary inputs. Rename raises an
-    ''' error when the target already exists, so DocumentoFinal.pdf has to be gone before each call.
+    ''' error when the target already exists, so one left by an interrupted run is deleted first.
     ''' </summary>
     Private Sub ProccessPdf(ByVal sPdfResultado As String)
         Dim sRutaCabecera As String
         Dim sRutaPie As String
 
-        Rename(sPdfResultado, "C:\temp\DocumentoFinal.pdf")
+        Try
+            If File.Exists("C:\temp\DocumentoFinal.pdf") Then File.Delete("C:\temp\DocumentoFinal.pdf")
+            Rename(sPdfResultado, "C:\temp\DocumentoFinal.pdf")
+        Catch ex As Exception
+            objMsgBoxVoz.Show(ex.Message, False, False, False, "", "")
+            Exit Sub
+        End Try
 
         Dim byFichero() As Byte
         Dim sSql As String
@@ -603,6 +609,7 @@ Public Class frmEnviarEmail
         destinationDocument.Open()
 
         ' Fusionar los archivos PDF en orden
+        Dim bFalloDocumento As Boolean
         For i As Integer = 0 To 2
             Dim sArchivoFusion = ""
             If i = 0 Then sArchivoFusion = sRutaCabecera
@@ -611,12 +618,18 @@ Public Class frmEnviarEmail
             Try
                 AddPdf(sArchivoFusion, destinationDocument, writer)
             Catch ex As Exception
+                ' A missing header or footer is skipped; a document that fails is shown and sent unmerged.
+                If i = 1 Then
+                    objMsgBoxVoz.Show(ex.Message, False, False, False, "", "")
+                    bFalloDocumento = True
+                End If
             End Try
         Next
 
         ' Cerrar el documento PDF para la fusión
         destinationDocument.Close()
         writer.Close()
+        If bFalloDocumento Then File.Copy("C:\temp\DocumentoFinal.pdf", sPdfResultado, True)
 
         If File.Exists(sRutaCabecera) Then
             Try

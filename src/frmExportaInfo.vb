@@ -56,7 +56,7 @@ Public Class frmExportaInfo
 
             ' Recorrer el grid para exportar todas las carpetas
             Dim lFilas As Integer = BandedGridView1.RowCount
-            For x = 0 To lFilas
+            For x = 0 To lFilas - 1
                 ' Rows are exported by their tick mark, not by focus or row selection.
                 If BandedGridView1.GetRowCellValue(x, "bolSelected") = True Then
                     strName = BandedGridView1.GetRowCellValue(x, "sNombreReport")

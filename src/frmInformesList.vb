@@ -268,18 +268,15 @@ Public Class frmInformesList
                     strOrder = strOrder & strCampoOrden & ", "
                 End If
                 If Me.cboCampoOrdenaReal.Text <> "" Then
-                    strOrder = strOrder & Me.cboTablaOrdena.Text & "." & Me.cboCampoOrdenaReal.Text
+                    strOrder = strOrder & Me.cboTablaOrdena.Text & "." & Me.cboCampoOrdenaReal.Text & strOrdena
                 Else
                     strOrder = ""
                 End If
                 If Me.cboCampoOrdenaReal2.Text <> "" Then
-                    strOrder = strOrder & ", " & Me.cboTablaOrdena2.Text & "." & Me.cboCampoOrdenaReal2.Text
+                    strOrder = If(strOrder = "", " ORDER BY ", strOrder & ", ") & Me.cboTablaOrdena2.Text & "." & Me.cboCampoOrdenaReal2.Text & strOrdena
                 End If
                 If Me.cboCampoOrdenaReal3.Text <> "" Then
-                    strOrder = strOrder & ", " & Me.cboTablaOrdena3.Text & "." & Me.cboCampoOrdenaReal3.Text
-                End If
-                If strOrder <> "" Then
-                    strOrder = strOrder & " " & strOrdena
+                    strOrder = If(strOrder = "", " ORDER BY ", strOrder & ", ") & Me.cboTablaOrdena3.Text & "." & Me.cboCampoOrdenaReal3.Text & strOrdena
                 End If
 
             End If
@@ -514,7 +511,7 @@ Public Class frmInformesList
                 Case "String", 200 To 203
                     Me.txtCriterio1.Properties.Mask.MaskType = DevExpress.XtraEditors.Mask.MaskType.None
                     Me.txtCriterio1.Visible = True
-                Case 135
+                Case 135, 7
                     Me.Fecha1.Visible = True
                 Case 11
                     Me.chkSiNo.Visible = True

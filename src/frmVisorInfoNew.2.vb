@@ -31,21 +31,20 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim dtDatos As DataTable = objFunciones.LlenarDataTable(sCadSql, False, Nothing)
 
-        For Each Reader As DataRow In dtDatos.Rows
-            Using writer As New StreamWriter("c:\Temp\tmpReport.repx")
-                Dim strXML As String = Replace(objFunciones.QuitarNulo(Reader.Item("sTodoEntero")), "´", "'")
-                writer.WriteLine(strXML)
-            End Using
-
-            If sOrden = "" Then
-                sCadSql = Reader.Item("sSql").ToString + " " + sWhere + " " + Reader.Item("sGroupBy").ToString + " " + Reader.Item("sOrderBy").ToString
-            Else
-                sCadSql = Reader.Item("sSql").ToString + " " + sWhere + " " + Reader.Item("sGroupBy").ToString + " " + sOrden
-            End If
-            sCadSql = Replace(sCadSql, "´", "'")
-        Next
-
         Try
+            For Each Reader As DataRow In dtDatos.Rows
+                Using writer As New StreamWriter("c:\Temp\tmpReport.repx")
+                    Dim strXML As String = Replace(objFunciones.QuitarNulo(Reader.Item("sTodoEntero")), "´", "'")
+                    writer.WriteLine(strXML)
+                End Using
+
+                If sOrden = "" Then
+                    sCadSql = Reader.Item("sSql").ToString + " " + sWhere + " " + Reader.Item("sGroupBy").ToString + " " + Reader.Item("sOrderBy").ToString
+                Else
+                    sCadSql = Reader.Item("sSql").ToString + " " + sWhere + " " + Reader.Item("sGroupBy").ToString + " " + sOrden
+                End If
+                sCadSql = Replace(sCadSql, "´", "'")
+            Next
 
             Report = New rptBaseReport
             Report.sFiltro = sFiltro

@@ -51,39 +51,38 @@ Partial Public Class frmVisorInfoNew
 
         dt = objFunciones.LlenarDataTable(sSQL, False, Nothing)
 
-        For Each dr As DataRow In dt.Rows
-            ' StreamWriter overwrites the file and sits outside the Try, so a missing c:\Temp
-            ' folder raises to the caller. With several matching rows, only the last row's layout,
-            ' query and colours remain.
-            Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                ' Layouts are stored with ´ in place of the apostrophe, so the apostrophe is
-                ' restored before the file is written.
-                sTmp = Replace(sSql1, "´", "'")
-                MyWriter.WriteLine(sTmp)
-            End Using
-
-            sSql1 = ""
-            If sOrden = "" Then
-                ' sWhere goes between the stored SELECT and GROUP BY exactly as given, so it must
-                ' carry its own WHERE keyword or be empty. For example, "SELECT ... FROM X" +
-                ' "WHERE n=5" + "GROUP BY a" + "ORDER BY b".
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
-            Else
-                ' A non-empty sOrden replaces the stored sOrderBy entirely, so it must include
-                ' ORDER BY itself.
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
-            End If
-            'Para que funcione el parámetro ´
-            sSQL = Replace(sSQL, "´", "'")
-
-            'Comprobar Color ODD del informe si se quiere
-            bUtilODD = objFunciones.QuitarNuloN(dr.Item("bUtilizaODD"))
-            sColorODD1 = objFunciones.QuitarNulo(dr.Item("sColorODD1"))
-            sColorODD2 = objFunciones.QuitarNulo(dr.Item("sColorODD2"))
-        Next
-
         Try
+            For Each dr As DataRow In dt.Rows
+                ' StreamWriter overwrites the file, so with several matching rows only the last row's
+                ' layout, query and colours remain.
+                Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
+                    sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
+                    ' Layouts are stored with ´ in place of the apostrophe, so the apostrophe is
+                    ' restored before the file is written.
+                    sTmp = Replace(sSql1, "´", "'")
+                    MyWriter.WriteLine(sTmp)
+                End Using
+
+                sSql1 = ""
+                If sOrden = "" Then
+                    ' sWhere goes between the stored SELECT and GROUP BY exactly as given, so it must
+                    ' carry its own WHERE keyword or be empty. For example, "SELECT ... FROM X" +
+                    ' "WHERE n=5" + "GROUP BY a" + "ORDER BY b".
+                    sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
+                Else
+                    ' A non-empty sOrden replaces the stored sOrderBy entirely, so it must include
+                    ' ORDER BY itself.
+                    sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
+                End If
+                'Para que funcione el parámetro ´
+                sSQL = Replace(sSQL, "´", "'")
+
+                'Comprobar Color ODD del informe si se quiere
+                bUtilODD = objFunciones.QuitarNuloN(dr.Item("bUtilizaODD"))
+                sColorODD1 = objFunciones.QuitarNulo(dr.Item("sColorODD1"))
+                sColorODD2 = objFunciones.QuitarNulo(dr.Item("sColorODD2"))
+            Next
+
             report.LoadLayout("c:\Temp\tmpReport.repx")
             report.DataSource = objFunciones.LlenarDataSet(sSQL)
             DocumentViewer1.DocumentSource = report
@@ -104,7 +103,8 @@ Partial Public Class frmVisorInfoNew
             sColorODD1 = ""
             sColorODD2 = ""
         Catch ex As Exception
-
+            ' A name with no layout (the one MuestraFormato fell back from) stays silent.
+            If dt.Rows.Count > 0 Then objMsgBoxVoz.Show(ex.Message & " " & sNombreInfo, False, False, False, "", "")
         End Try
     End Sub
     ''' <summary>
@@ -126,44 +126,8 @@ Partial Public Class frmVisorInfoNew
 
         dt = objFunciones.LlenarDataTable(sSQL, False, Nothing)
 
-        For Each dr As DataRow In dt.Rows
-            Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                sTmp = Replace(sSql1, "´", "'")
-                MyWriter.WriteLine(sTmp)
-            End Using
-
-            sSql1 = ""
-            If sOrden = "" Then
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
-            Else
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
-            End If
-            'Para que funcione el parámetro ´
-            sSQL = Replace(sSQL, "´", "'")
-
-            'Comprobar Color ODD del informe si se quiere
-            bUtilODD = objFunciones.QuitarNuloN(dr.Item("bUtilizaODD"))
-            sColorODD1 = objFunciones.QuitarNulo(dr.Item("sColorODD1"))
-            sColorODD2 = objFunciones.QuitarNulo(dr.Item("sColorODD2"))
-        Next
-
-        ' If no layout has this name, fall back to the first layout of the group. This parameter
-        ' hides the sGrupo field, and CargaFormatos uses the field, so callers must set both. The
-        ' fallback reads no ODD colours, so those rows print without banding.
-        If dt.Rows.Count = 0 Then
-            If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
-                sSQL = "Select * FROM InformesNew WHERE sGrupo='" & Replace(sGrupo, "'", "''") & "' "
-            Else
-                sSQL = "SELECT * FROM InformesNew WHERE sGrupo='" & Replace(sGrupo, "'", "''") & "' AND bNoVerPrecios=0"
-            End If
-
-            dt = objFunciones.LlenarDataTable(sSQL, False, Nothing)
-
-            ' If the group is also empty, no file is written. LoadLayout then throws and the
-            ' message below is shown.
-            If dt.Rows.Count > 0 Then
-                Dim dr As DataRow = dt.Rows(0)
+        Try
+            For Each dr As DataRow In dt.Rows
                 Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
                     sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
                     sTmp = Replace(sSql1, "´", "'")
@@ -178,11 +142,47 @@ Partial Public Class frmVisorInfoNew
                 End If
                 'Para que funcione el parámetro ´
                 sSQL = Replace(sSQL, "´", "'")
+
+                'Comprobar Color ODD del informe si se quiere
+                bUtilODD = objFunciones.QuitarNuloN(dr.Item("bUtilizaODD"))
+                sColorODD1 = objFunciones.QuitarNulo(dr.Item("sColorODD1"))
+                sColorODD2 = objFunciones.QuitarNulo(dr.Item("sColorODD2"))
+            Next
+
+            ' If no layout has this name, fall back to the first layout of the group. This parameter
+            ' hides the sGrupo field, and CargaFormatos uses the field, so callers must set both. The
+            ' fallback reads no ODD colours, so those rows print without banding.
+            If dt.Rows.Count = 0 Then
+                If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
+                    sSQL = "Select * FROM InformesNew WHERE sGrupo='" & Replace(sGrupo, "'", "''") & "' "
+                Else
+                    sSQL = "SELECT * FROM InformesNew WHERE sGrupo='" & Replace(sGrupo, "'", "''") & "' AND bNoVerPrecios=0"
+                End If
+
+                dt = objFunciones.LlenarDataTable(sSQL, False, Nothing)
+
+                ' If the group is also empty, no file is written. LoadLayout then throws and the
+                ' message below is shown.
+                If dt.Rows.Count > 0 Then
+                    Dim dr As DataRow = dt.Rows(0)
+                    Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
+                        sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
+                        sTmp = Replace(sSql1, "´", "'")
+                        MyWriter.WriteLine(sTmp)
+                    End Using
+
+                    sSql1 = ""
+                    If sOrden = "" Then
+                        sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
+                    Else
+                        sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
+                    End If
+                    'Para que funcione el parámetro ´
+                    sSQL = Replace(sSQL, "´", "'")
+                End If
+
+
             End If
-
-
-        End If
-        Try
             report.LoadLayout("c:\Temp\tmpReport.repx")
             report.DataSource = objFunciones.LlenarDataSet(sSQL)
             counter = 0
@@ -242,24 +242,24 @@ Partial Public Class frmVisorInfoNew
 
         dt = objFunciones.LlenarDataTable(sSQL, False, Nothing)
 
-        For Each dr As DataRow In dt.Rows
-            Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                sTmp = Replace(sSql1, "´", "'")
-                MyWriter.WriteLine(sTmp)
-            End Using
-
-            sSql1 = ""
-            If sOrden = "" Then
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
-            Else
-                sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
-            End If
-            'Para que funcione el parámetro ´
-            sSQL = Replace(sSQL, "´", "'")
-
-        Next
         Try
+            For Each dr As DataRow In dt.Rows
+                Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
+                    sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
+                    sTmp = Replace(sSql1, "´", "'")
+                    MyWriter.WriteLine(sTmp)
+                End Using
+
+                sSql1 = ""
+                If sOrden = "" Then
+                    sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
+                Else
+                    sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & sOrden
+                End If
+                'Para que funcione el parámetro ´
+                sSQL = Replace(sSQL, "´", "'")
+
+            Next
             If bPdf = False Then
                 report.LoadLayout("c:\Temp\tmpReport.repx")
                 report.DataSource = objFunciones.LlenarDataSet(sSQL)

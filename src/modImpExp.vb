@@ -21,6 +21,7 @@ Module modImpExp
         Dim iCantiEfe As Integer
         Dim iCantiClasi As Integer
         Dim sCadSql As String
+        Dim bReemplazar As Boolean
         Try
             REM Comprobamos que sea un fichero corrrecto o no.
             FileOpen(1, sFile, OpenMode.Binary)
@@ -66,7 +67,8 @@ Module modImpExp
                                          " (Aceptar=Reemplazar)   (No=Otro Nombre)   (Cancelar=No hacer nada).", False, True, True, "", "")
                 Select Case iBotonAccionado
                     Case 6
-                        Borrar(Trim(TipInformes.sNombreReport), True)
+                        REM Se borra justo antes del Insert, cuando ya se ha leido el .rep
+                        bReemplazar = True
                     Case 7
                         Dim sNombInf As String = ""
                         Do
@@ -131,6 +133,7 @@ Module modImpExp
                          "(" & Campos & _
                          ") VALUES (" & Datos & ")"
 
+            If bReemplazar Then Borrar(Trim(TipInformes.sNombreReport), True)
             objFunciones.ExecuteSql(sCadSql, False, Nothing)
             REM Efectuada la inserción de los datos del informe, inserto en sus Tablas 
             REM los del tratamiento de email, etc.

@@ -34,24 +34,37 @@ Module modPDF
             Dim iRotation As Integer = oInPdfReader.GetPageRotation(iCurPageNum)
 
             Dim oPdfImportedPage As PdfImportedPage = oPdfWriter.GetImportedPage(oInPdfReader, iCurPageNum)
+            ' Tamaño de la página tal como se ve, ya girada
+            Dim oTamanyo As iTextSharp.text.Rectangle = oInPdfReader.GetPageSizeWithRotation(iCurPageNum)
 
-            If oPdfImportedPage.Width <= oPdfImportedPage.Height Then
+            If oTamanyo.Width <= oTamanyo.Height Then
                 oPdfDoc.SetPageSize(PageSize.LETTER)
             Else
                 oPdfDoc.SetPageSize(PageSize.LETTER.Rotate())
             End If
             oPdfDoc.NewPage()
 
-            Dim rotateRatio As Single = oPdfDoc.PageSize.Width / oInPdfReader.GetPageSize(iCurPageNum).Width
-            Dim rotateRatioX As Single = oPdfDoc.PageSize.Height / oInPdfReader.GetPageSize(iCurPageNum).Height
+            Dim rotateRatio As Single = oPdfDoc.PageSize.Width / oTamanyo.Width
+            Dim rotateRatioX As Single = oPdfDoc.PageSize.Height / oTamanyo.Height
 
             Dim ratio As Single = Math.Min(rotateRatio, rotateRatioX)
 
-            Dim translateX As Single = (oPdfDoc.PageSize.Width - (oPdfImportedPage.Width * ratio)) / 2
-            Dim translateY As Single = (oPdfDoc.PageSize.Height - (oPdfImportedPage.Height * ratio)) / 2
-            oPdfContentByte.AddTemplate(oPdfImportedPage, ratio, 0, 0, ratio, translateX, translateY)
+            Dim translateX As Single = (oPdfDoc.PageSize.Width - (oTamanyo.Width * ratio)) / 2
+            Dim translateY As Single = (oPdfDoc.PageSize.Height - (oTamanyo.Height * ratio)) / 2
+            Select Case iRotation
+                Case 90
+                    oPdfContentByte.AddTemplate(oPdfImportedPage, 0, -ratio, ratio, 0, translateX, translateY + (oTamanyo.Height * ratio))
+                Case 180
+                    oPdfContentByte.AddTemplate(oPdfImportedPage, -ratio, 0, 0, -ratio, translateX + (oTamanyo.Width * ratio), translateY + (oTamanyo.Height * ratio))
+                Case 270
+                    oPdfContentByte.AddTemplate(oPdfImportedPage, 0, ratio, -ratio, 0, translateX + (oTamanyo.Width * ratio), translateY)
+                Case Else
+                    oPdfContentByte.AddTemplate(oPdfImportedPage, ratio, 0, 0, ratio, translateX, translateY)
+            End Select
 
         End While
+        oPdfWriter.FreeReader(oInPdfReader)
+        oInPdfReader.Close()
     End Sub
 
 End Module

@@ -136,6 +136,8 @@ Public Class rptBaseReport
                 ' an optional column matched by the same name, e.g. x_A_B_C gives WHERE A='<row
                 ' B>' AND C='<row C>'.
                 camps = Split(srpt(i).Name, "_")
+                ' A name without parts 1 and 2, such as a designer default, has no subreport to fill.
+                If UBound(camps) < 2 Then Continue For
 
                 If camps(1) = "HojasRuta" Then
                     camps(1) = "strNumHojaRuta"

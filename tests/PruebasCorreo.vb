@@ -36,6 +36,8 @@ Public Class PruebasCorreo
             File.Delete(sFichero)
         Next
         File.WriteAllText("C:\Temp\plano P-0001.pdf", "plano")
+        ' Lo que dejó un envío interrumpido no impide unir el PDF.
+        File.WriteAllText("C:\temp\DocumentoFinal.pdf", "resto")
         Dim sOtro As String = Path.Combine(Entorno.sTrabajo, "condiciones.txt")
         File.WriteAllText(sOtro, "condiciones")
         Dim sFirma As String = Application.StartupPath & "\---FirmaEmail1-Ana.fir"
@@ -76,6 +78,10 @@ Public Class PruebasCorreo
         Assert.Equal("CABECERA PRUEBA", lstPaginas(0))
         Assert.Contains("P-0001", lstPaginas(1))
         Assert.Equal("PIE PRUEBA", lstPaginas(2))
+        ' El pie es una página girada 90 grados: sigue apaisada en el PDF unido.
+        Dim objLector As New iTextSharp.text.pdf.PdfReader("C:\Temp\" & PDF_PRESUPUESTO)
+        Assert.True(objLector.GetPageSizeWithRotation(3).Width > objLector.GetPageSizeWithRotation(3).Height)
+        objLector.Close()
 
         Dim sCorreo As String = File.ReadAllText(Directory.GetFiles(Entorno.sCorreo, "*.eml").Single())
         Assert.Matches("(?m)^To: alfa@cliente\.test\r$", sCorreo)

@@ -63,6 +63,16 @@ Public Class PruebasFormatos
         Visor(FACTURAS, "WHERE FacClientes.strNumFactura='F-0001'", "F-0001").MuestraFormato("Factura B", False, FACTURAS)
         Assert.Equal(nTrabajos + 2, Trabajos().Count)
         Assert.True(CBool(Valor("SELECT bolImpresa FROM FacClientes WHERE strNumFactura='F-0001'")))
+
+        ' Si el diseño no se puede escribir en c:\Temp, se avisa y no se imprime.
+        Directory.CreateDirectory("c:\Temp\tmpReport.repx")
+        Try
+            Visor(FACTURAS, "WHERE FacClientes.strNumFactura='F-0001'", "F-0001").MuestraFormato("Factura B", True, FACTURAS)
+        Finally
+            Directory.Delete("c:\Temp\tmpReport.repx")
+        End Try
+        Assert.Contains(" Factura B", objMensajes.lstMensajes.Single())
+        Assert.Equal(nTrabajos + 2, Trabajos().Count)
     End Sub
 
     <Fact>

@@ -14,7 +14,7 @@ Public Class PruebasListados
         If Not frm.slueInformes.IsPopupOpen Then frm.slueInformes.ShowPopup()
         Dim nFila As Integer = Enumerable.Range(0, frm.slueInformesView.RowCount).First(Function(h) frm.slueInformesView.GetRowCellValue(h, "sNombreReport") = "Listado clientes")
         Llamar(frm.slueInformes, "Elegir", nFila)
-        Pulsar(frm, "WizardControl1_NextClick")
+        frm.WizardControl1.Controls.OfType(Of FlowLayoutPanel).Single().Controls.OfType(Of Button).Single(Function(b) b.Text = "Siguiente >").PerformClick()
         Return frm
     End Function
 
@@ -85,6 +85,15 @@ Public Class PruebasListados
         Assert.Contains("1.000,50", sDocumento)
         Assert.DoesNotContain("Beta Obras", sDocumento)
         Assert.DoesNotContain("Brien", sDocumento)
+
+        ' Si el diseño no se puede escribir en c:\Temp, se avisa y el listado sigue abierto.
+        Directory.CreateDirectory("c:\Temp\tmpReport.repx")
+        Try
+            VistaPrevia(frm)
+        Finally
+            Directory.Delete("c:\Temp\tmpReport.repx")
+        End Try
+        Assert.EndsWith(" Listado clientes", objMensajes.lstMensajes.Single())
     End Sub
 
     <Fact>
@@ -167,10 +176,24 @@ Public Class PruebasListados
         Dim sDocumento As String = VistaPrevia(frm)
         Assert.Contains("Beta Obras", sDocumento)
         Assert.DoesNotContain("Alfa Eléctrica", sDocumento)
+
+        ' Un campo de fecha con el código 7 también se pide en el calendario.
+        objFunciones.ExecuteSql("UPDATE InformesClasi SET TipoCampo='7' WHERE IdInforme='Listado clientesdtmFechaAlta'", False, Nothing)
+        Try
+            frm = AbrirListado()
+        Finally
+            objFunciones.ExecuteSql("UPDATE InformesClasi SET TipoCampo='135' WHERE IdInforme='Listado clientesdtmFechaAlta'", False, Nothing)
+        End Try
+        Pulsar(frm, "btnNuevoFiltro_ElementClick")
+        frm.cboCampos.SelectedIndex = frm.cboCampos.Properties.Items.IndexOf("Alta")
+        frm.cboOperadores.SelectedIndex = frm.cboOperadores.Properties.Items.IndexOf(" mayor que ")
+        Assert.True(frm.Fecha1.Visible AndAlso Not frm.txtCriterio1.Visible)
+        Condicion(frm, "Alta", " mayor que ", #1/1/2021#)
+        Assert.Equal({"Clientes.dtmFechaAlta >'01/01/2021'"}, Lineas(frm.lstSql))
     End Sub
 
     <Fact>
-    Public Sub Orden_TresCamposYElSentidoEnElUltimo()
+    Public Sub Orden_TresCamposCadaUnoEnElSentidoElegido()
         Dim frm As frmInformesList = AbrirListado()
         Pulsar(frm, "btnNuevoFiltro_ElementClick")
         Condicion(frm, "Población", " igual a ", "Valencia")
@@ -184,9 +207,17 @@ Public Class PruebasListados
         Dim sDocumento As String = VistaPrevia(frm, frmVisor)
 
         Assert.Equal(" WHERE Clientes.strPoblacion ='Valencia' OR Clientes.strPoblacion ='Sevilla'", frmVisor.sWhere)
-        Assert.Equal(" ORDER BY Clientes.strPoblacion, Clientes.numRiesgo, Clientes.strNombre  DESC", frmVisor.sOrden)
-        Dim nBrien As Integer = sDocumento.IndexOf("O'Brien Hostal")
-        Assert.True(nBrien >= 0 AndAlso nBrien < sDocumento.IndexOf("Gamma Reformas") AndAlso sDocumento.IndexOf("Gamma Reformas") < sDocumento.IndexOf("Alfa Eléctrica"))
+        Assert.Equal(" ORDER BY Clientes.strPoblacion DESC, Clientes.numRiesgo DESC, Clientes.strNombre DESC", frmVisor.sOrden)
+        Dim nAlfa As Integer = sDocumento.IndexOf("Alfa Eléctrica")
+        Assert.True(nAlfa >= 0 AndAlso nAlfa < sDocumento.IndexOf("Gamma Reformas") AndAlso sDocumento.IndexOf("Gamma Reformas") < sDocumento.IndexOf("O'Brien Hostal"))
+
+        ' Sin el primer campo, el segundo abre el ORDER BY.
+        frm.cboCampoOrdena.SelectedIndex = -1
+        frm.cboCampoOrdena3.SelectedIndex = -1
+        frm.cboAscDesc.SelectedIndex = 0
+        sDocumento = VistaPrevia(frm, frmVisor)
+        Assert.Equal(" ORDER BY Clientes.numRiesgo ASC", frmVisor.sOrden)
+        Assert.True(sDocumento.IndexOf("O'Brien Hostal") < sDocumento.IndexOf("Gamma Reformas") AndAlso sDocumento.IndexOf("Gamma Reformas") < sDocumento.IndexOf("Alfa Eléctrica"))
     End Sub
 
     ''' <summary>Fila de la rejilla de filtros guardados cuyo texto es sFiltro, enfocada.</summary>

@@ -119,6 +119,18 @@ Public Class PruebasMantenimiento
         Next
         Assert.Equal({"Listado proveedoresstrNombre|Listado proveedores|Proveedores|strNombre|Nombre|202"}, Filas(CLASI))
         Assert.Equal(1, frm.BandedGridView1.RowCount)
+
+        ' Editar una fila que otro ya cambió: avisa y sigue en consulta, sin Validar.
+        frm.BandedGridView1.FocusedRowHandle = 0
+        Pulsar(frm, "BandedGridView1_DoubleClick")
+        objFunciones.ExecuteSql("UPDATE InformesClasi SET IdInforme='Otro' WHERE IdInforme='Listado proveedoresstrNombre'", False, Nothing)
+        Try
+            frm.cmdEditar.PerformClick()
+        Finally
+            objFunciones.ExecuteSql("UPDATE InformesClasi SET IdInforme='Listado proveedoresstrNombre' WHERE IdInforme='Otro'", False, Nothing)
+        End Try
+        Assert.Equal("El código no existe.", objMensajes.lstMensajes.Last())
+        Assert.True(frm.cmdNuevo.Visible AndAlso Not frm.cmdValidar.Visible)
     End Sub
 
     <Fact>
@@ -210,6 +222,15 @@ Public Class PruebasMantenimiento
         Importar("Ajeno.axs")
         Assert.Equal("El archivo Ajeno.axs no ha sido creado con el Generador de Reports.", objMensajes.lstMensajes.Single())
         Assert.Equal(nInformes, CInt(Valor("SELECT COUNT(*) FROM InformesNew")))
+
+        ' Uno cortado a medias avisa y queda cerrado: el siguiente se puede abrir.
+        Exportar("Exportable", "Cortado.axs")
+        File.WriteAllBytes("Cortado.axs", File.ReadAllBytes("Cortado.axs").Take(40).ToArray())
+        Importar("Cortado.axs")
+        Importar("Ajeno.axs")
+        Assert.StartsWith("El archivo Cortado.axs a generado este Error:", objMensajes.lstMensajes(1))
+        Assert.Equal(objMensajes.lstMensajes(0), objMensajes.lstMensajes(2))
+        Assert.Equal(nInformes, CInt(Valor("SELECT COUNT(*) FROM InformesNew")))
     End Sub
 
     <Fact>
@@ -222,6 +243,13 @@ Public Class PruebasMantenimiento
         Importar("Existente.axs")
         Assert.Equal("Cambiada", Valor("SELECT sDescripcion FROM InformesNew WHERE sNombreReport='Exportable'"))
 
+        ' Reemplazar sin su .rep: falla antes de borrar, y el informe sigue.
+        File.Move("Existente.rep", "Existente.falta")
+        objMensajes.colRespuestas.Enqueue(MsgBoxResult.Yes)
+        Importar("Existente.axs")
+        File.Move("Existente.falta", "Existente.rep")
+        Assert.Equal("Cambiada", Valor("SELECT sDescripcion FROM InformesNew WHERE sNombreReport='Exportable'"))
+
         objMensajes.colRespuestas.Enqueue(MsgBoxResult.Yes)
         Importar("Existente.axs")
         Assert.Equal(lstAntes, Guardado("Exportable"))
@@ -231,6 +259,6 @@ Public Class PruebasMantenimiento
         Importar("Existente.axs")
         Assert.Equal(lstAntes, Guardado("Exportable"))
         Assert.Equal(lstAntes.Select(Function(s) s.Replace("Exportable", "Exportable copia")), Guardado("Exportable copia"))
-        Assert.Equal(3, objMensajes.lstMensajes.Count)
+        Assert.Equal(5, objMensajes.lstMensajes.Count)
     End Sub
 End Class
