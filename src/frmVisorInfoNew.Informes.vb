@@ -46,14 +46,14 @@ Partial Public Class frmVisorInfoNew
                 sCadSql = Replace(sCadSql, "´", "'")
             Next
 
-            Report = New rptBaseReport
-            Report.sFiltro = sFiltro
-            Report.LoadLayout("c:\Temp\tmpReport.repx")
+            report = New rptBaseReport
+            report.sFiltro = sFiltro
+            report.LoadLayout("c:\Temp\tmpReport.repx")
 
-            Report.DataSource = objFunciones.LlenarDataSet(sCadSql)
-            DocumentViewer1.DocumentSource = Report
+            report.DataSource = objFunciones.LlenarDataSet(sCadSql)
+            DocumentViewer1.DocumentSource = report
 
-            Report.CreateDocument()
+            report.CreateDocument()
 
             My.Computer.FileSystem.DeleteFile("c:\Temp\tmpReport.repx")
             btnEnviaPdf.Enabled = True
