@@ -662,10 +662,10 @@ Public Class frmInformesList
     Private Sub Fecha2_KeyDown(sender As Object, e As KeyEventArgs) Handles Fecha2.KeyDown
         If e.KeyCode = Keys.Return Then Me.cmdAgregarAFiltro.Focus()
     End Sub
-    Private Sub frmCargaInformes_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmInformesList_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F11 Or e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
-    Private Sub frmCargaInformes_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmInformesList_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         objFunciones.InicializaForm(Me, "")
 
@@ -787,7 +787,7 @@ Public Class frmInformesList
     Private Sub lstFrase_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstFrase.SelectedIndexChanged
         Me.lstSql.SelectedIndex = Me.lstFrase.SelectedIndex
     End Sub
-    Private Sub frmInformesListados_Activated(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub frmInformesList_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         If bActivate = False Then slueInformes.ShowPopup()
         bActivate = True
     End Sub
