@@ -27,7 +27,7 @@ Partial Public Class frmVisorInfoNew
         InitializeComponent()
     End Sub
 
-    Private Sub frmPreview_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVisorInfoNew_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         objFunciones.InicializaForm(Me, "")
     End Sub
 
@@ -40,7 +40,7 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sql, sTmp As String
+        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             ' Users flagged bNoVerPrecios only get layouts marked bNoVerPrecios=0. A hidden layout
             ' behaves the same as a missing one.
@@ -117,7 +117,7 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sql, sTmp As String
+        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             sSQL = "SELECT * FROM InformesNew WHERE sNombreReport='" & Replace(sNombreInfo, "'", "''") & "' "
         Else
@@ -233,7 +233,7 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sql, sTmp As String
+        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             sSQL = "SELECT * FROM InformesNew WHERE sNombreReport='" & Replace(sNombreInfo, "'", "''") & "' "
         Else
