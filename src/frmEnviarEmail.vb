@@ -87,7 +87,7 @@ Public Class frmEnviarEmail
             MsgBox(ex.Message)
         End Try
 
-        ' The path is attached before ProccessPdf runs, and ProccessPdf writes its merged result
+        ' The path is attached before ProcessPdf runs, and ProcessPdf writes its merged result
         ' back to this same path, so the attachment ends up pointing at the merged file. Any
         ' change there must keep the output at sPdfResultado.
         objEnviarEmails.AdjuntarArchivo(sRutaCompletaPdf)
@@ -96,7 +96,7 @@ Public Class frmEnviarEmail
         ' Per-report flag. When true, header and footer pages stored in InformesNew are wrapped
         ' around the exported PDF.
         bUtilizaPdfs = objFunciones.Vinculo("InformesNew", "bUtilizaPdfs", "sNombreReport", sNombreInfo, NumTipoDato.Texto, NumTipoDato.Booleano, "", False, Nothing)
-        If bUtilizaPdfs Then ProccessPdf(sRutaCompletaPdf)
+        If bUtilizaPdfs Then ProcessPdf(sRutaCompletaPdf)
 
         ' Clause PDFs are produced only for quotes and only when ImpClausulas is set. DISTINCT
         ' gives one PDF per clause report even when many lines share a family, and families with
@@ -110,15 +110,14 @@ Public Class frmEnviarEmail
 
                 If dtClausulas.Rows.Count > 0 Then
                     For Each rowClausulas As DataRow In dtClausulas.Rows
-                        Dim report As New XtraReport
-                        report = objInformes.DameRpt(rowClausulas("strClausula"), "Cláusulas", " WHERE PreClientes.strNumPresupuesto='" & Replace(objInformes.struDatosEnvioEmail.sNumDoc, "'", "''") & "'", True)
+                        Dim rptClausula As XtraReport = objInformes.DameRpt(rowClausulas("strClausula"), "Cláusulas", " WHERE PreClientes.strNumPresupuesto='" & Replace(objInformes.struDatosEnvioEmail.sNumDoc, "'", "''") & "'", True)
                         Dim sNombreFichero As String
                         sNombreFichero = objConfiguracion.struConfiUsuarios.RutaPDF & "\" & rowClausulas("strClausula") & " " & objInformes.struDatosEnvioEmail.sNumDoc & ".pdf"
                         ' Each clause file is attached only after its export succeeds. A failure
                         ' is reported and the loop moves on to the next clause.
                         Try
                             Using fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
-                                report.ExportToPdf(fs)
+                                rptClausula.ExportToPdf(fs)
                             End Using
                             objEnviarEmails.AdjuntarArchivo(sNombreFichero)
                         Catch ex As Exception
@@ -135,13 +134,12 @@ Public Class frmEnviarEmail
 
                 If dtClausulasProve.Rows.Count > 0 Then
                     For Each rowClausulas As DataRow In dtClausulasProve.Rows
-                        Dim report As New XtraReport
-                        report = objInformes.DameRpt(rowClausulas("strClausulaProve"), "Cláusulas Proveedores", " WHERE PreProveedores.strNumPresupuesto='" & Replace(objInformes.struDatosEnvioEmail.sNumDoc, "'", "''") & "'", True)
+                        Dim rptClausula As XtraReport = objInformes.DameRpt(rowClausulas("strClausulaProve"), "Cláusulas Proveedores", " WHERE PreProveedores.strNumPresupuesto='" & Replace(objInformes.struDatosEnvioEmail.sNumDoc, "'", "''") & "'", True)
                         Dim sNombreFichero As String
                         sNombreFichero = objConfiguracion.struConfiUsuarios.RutaPDF & "\" & rowClausulas("strClausulaProve") & " " & objInformes.struDatosEnvioEmail.sNumDoc & ".pdf"
                         Try
                             Using fs As New System.IO.FileStream(sNombreFichero, System.IO.FileMode.Create)
-                                report.ExportToPdf(fs)
+                                rptClausula.ExportToPdf(fs)
                             End Using
                             objEnviarEmails.AdjuntarArchivo(sNombreFichero)
                         Catch ex As Exception
@@ -174,35 +172,27 @@ Public Class frmEnviarEmail
         Select Case sTabla
             Case "PreProveedores"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Presupuesto Compra' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "PreProveedores"
                 sCampoNumDoc = "strNumPresupuesto"
             Case "PedProveedores"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Pedido Compra' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "PedProveedores"
                 sCampoNumDoc = "strNumPedido"
             Case "AlbProveedores"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Albaran Compra' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "AlbProveedores"
                 sCampoNumDoc = "strNumAlbaran"
             Case "FacProveedores"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Factura Compra' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "FacProveedores"
                 sCampoNumDoc = "strNumFactura"
             Case "PreClientes"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Presupuesto Venta' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "PreClientes"
                 sCampoNumDoc = "strNumPresupuesto"
             Case "PedClientes"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Pedido Venta' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "PedClientes"
                 sCampoNumDoc = "strNumPedido"
             Case "AlbClientes"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Albaran Venta' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "AlbClientes"
                 sCampoNumDoc = "strNumAlbaran"
             Case "FacClientes"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Factura Venta' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
-                sTabla = "FacClientes"
                 sCampoNumDoc = "strNumFactura"
             Case "OrdenReparacion"
                 sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Orden Reparacion' AND strNumDoc='" & Replace(sNumDoc, "'", "''") & "'"
@@ -212,8 +202,8 @@ Public Class frmEnviarEmail
                 Exit Sub
         End Select
 
-        Dim dtDocumentosINforme = objFunciones.LlenarDataTable(sSql, False, Nothing)
-        For Each row As DataRow In dtDocumentosINforme.Rows
+        Dim dtDocumentosInforme = objFunciones.LlenarDataTable(sSql, False, Nothing)
+        For Each row As DataRow In dtDocumentosInforme.Rows
             If objFunciones.QuitarNulo(row("strRutaImagen")) <> "" Then
                 lstArchivosVinculados.Items.Add(row("strRutaImagen"))
             End If
@@ -228,8 +218,8 @@ Public Class frmEnviarEmail
                 nIdEvento = objFunciones.Vinculo(sTabla, "numIdEvento", sCampoNumDoc, sNumDoc, NumTipoDato.Texto, NumTipoDato.Numerico, "", False, Nothing)
                 If nIdEvento <> 0 Then
                     sSql = "SELECT * FROM Docu_Fotos WHERE strTipoDoc='Eventos_CRM' AND strNumDoc='" & nIdEvento & "'"
-                    dtDocumentosINforme = objFunciones.LlenarDataTable(sSql, False, Nothing)
-                    For Each row As DataRow In dtDocumentosINforme.Rows
+                    dtDocumentosInforme = objFunciones.LlenarDataTable(sSql, False, Nothing)
+                    For Each row As DataRow In dtDocumentosInforme.Rows
                         If objFunciones.QuitarNulo(row("strRutaImagen")) <> "" Then
                             lstArchivosVinculados.Items.Add(row("strRutaImagen"))
                         End If
@@ -456,13 +446,11 @@ Public Class frmEnviarEmail
 
     Private Sub nbEnviar_ElementClick(sender As Object, e As DevExpress.XtraBars.Navigation.NavElementEventArgs) Handles nbEnviar.ElementClick
         Try
-            Dim sAsuntoCorreoLimpio = txtAsunto.Text
-
             ' The subject editor is multi-line. Line breaks are replaced by spaces because a mail
             ' subject is a single header line.
-            sAsuntoCorreoLimpio = objFunciones.EliminarSaltosLinea(txtAsunto.Text, " ")
+            Dim sAsuntoCorreoLimpio = objFunciones.EliminarSaltosLinea(txtAsunto.Text, " ")
 
-            If chkPrioridad.Checked Then objEnviarEmails.Importance = 2
+            If chkPrioridad.Checked Then objEnviarEmails.Importance = System.Net.Mail.MailPriority.High
             If chkConfirmacion.Checked Then objEnviarEmails.bConfirmacionLectura = True
 
 
@@ -504,11 +492,6 @@ Public Class frmEnviarEmail
 
         For nFicherosAdjuntos = 0 To UBoundAttach - 1
             objEnviarEmails.AdjuntarArchivo(arFicheros(nFicherosAdjuntos))
-            Dim sNameAttachment As String = arFicheros(nFicherosAdjuntos)
-            Dim nCaracterFilAttch As Integer = sNameAttachment.LastIndexOf("\")
-            If nCaracterFilAttch <> -1 Then
-                sNameAttachment = sNameAttachment.Substring(nCaracterFilAttch + 1)
-            End If
         Next
 
     End Sub
@@ -546,7 +529,6 @@ Public Class frmEnviarEmail
 
         Dim rowDocParaAdjuntar As DataRow
         If dtDocuFotosFromArticulosParaAdjuntar.Rows.Count > 0 Then
-            rowDocParaAdjuntar = dtDocuFotosFromArticulosParaAdjuntar.Rows(0)
             For Each rowDocParaAdjuntar In dtDocuFotosFromArticulosParaAdjuntar.Rows
                 If Not (IsDBNull(rowDocParaAdjuntar.Item("memFichero"))) Then
                     byFichero = DirectCast(rowDocParaAdjuntar.Item("memFichero"), Byte())
@@ -563,7 +545,7 @@ Public Class frmEnviarEmail
     ''' pages, document pages and footer pages, and deletes the temporary inputs. Rename raises an
     ''' error when the target already exists, so one left by an interrupted run is deleted first.
     ''' </summary>
-    Private Sub ProccessPdf(ByVal sPdfResultado As String)
+    Private Sub ProcessPdf(ByVal sPdfResultado As String)
         Dim sRutaCabecera As String
         Dim sRutaPie As String
 

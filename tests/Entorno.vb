@@ -98,7 +98,7 @@ Public MustInherit Class Prueba
 
     Public Sub New()
         ' Cada prueba empieza sin los ficheros que otra dejó abiertos hasta su finalización
-        ' (frmEnviarEmail.ProccessPdf no cierra el FileStream del PDF que escribe).
+        ' (frmEnviarEmail.ProcessPdf no cierra el FileStream del PDF que escribe).
         GC.Collect()
         GC.WaitForPendingFinalizers()
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
