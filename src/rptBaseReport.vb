@@ -18,7 +18,6 @@ Public Class rptBaseReport
     ''' </summary>
     Public sWhere, sFiltro As String
     Dim srpt() As XRSubreport
-    Dim ccr As XRControl
     ''' <summary>
     ''' Shared with CargaSubReport, which uses it to know which srpt entry to fill.
     ''' </summary>
@@ -36,7 +35,6 @@ Public Class rptBaseReport
                     ' Grows by one per subreport, keeping band and control order.
                     ReDim Preserve srpt(nSub)
                     srpt(nSub) = ctrl
-                    ccr = ctrl
                     nSub = nSub + 1
                     bSub = True
                 End If
@@ -46,8 +44,7 @@ Public Class rptBaseReport
                 End If
 
                 If ctrl.Name = "lblFirma" Then
-                    Dim lbl As New XRLabel
-                    lbl = ctrl
+                    Dim lbl As XRLabel = ctrl
                     ' Runs again for every lblFirma label; each call registers the same editor
                     ' name.
                     RegisterComboBoxEditor()
@@ -216,17 +213,17 @@ Public Class rptBaseReport
     ''' Read-only list Firma 1 to Firma 4; the name must match the EditorName set on lblFirma.
     ''' </summary>
     Private Sub RegisterComboBoxEditor()
-        Dim ceStudentListField As New RepositoryItemComboBox()
-        ceStudentListField.TextEditStyle = Controls.TextEditStyles.DisableTextEditor
-        ceStudentListField.ImmediatePopup = True
+        Dim ceFirmas As New RepositoryItemComboBox()
+        ceFirmas.TextEditStyle = Controls.TextEditStyles.DisableTextEditor
+        ceFirmas.ImmediatePopup = True
         ' Populate the editor list with items. This efectively generates
         ' a data source for the end-user to pick a value from. 
         For i As Integer = 0 To 3 Step 1
-            ceStudentListField.Items.Add(String.Format("Firma {0}", i + 1))
+            ceFirmas.Items.Add(String.Format("Firma {0}", i + 1))
         Next i
         ' Registers the editor and assigns it a unique reference. 
         ' This reference is later used by DataSource developers when 
         ' configuring the "Content" property of a report field. 
-        Instance.RegisterEditor("ComboBoxEditor", "ComboBox Editor", "Custom", ceStudentListField)
+        Instance.RegisterEditor("ComboBoxEditor", "ComboBox Editor", "Custom", ceFirmas)
     End Sub
 End Class
