@@ -16,8 +16,8 @@ Module modImpExp
     Dim TipInfoClasi As TipoInfoClasi
 
     Public Sub Importar(ByVal sFile As String)
-        Dim sNombreInf As String = "" 'no siempre usaremos el del fichero.
-        Dim sCadena2Lee As String = "gesReport"
+        Dim sMarcaFichero As String = ""
+        Dim sMarca As String = "gesReport"
         Dim iCantiEfe As Integer
         Dim iCantiClasi As Integer
         Dim sCadSql As String
@@ -28,9 +28,9 @@ Module modImpExp
 
             Dim lTamanyo As Long
             FileGet(1, lTamanyo)
-            sNombreInf = New String(" "c, CInt(lTamanyo))
-            FileGet(1, sNombreInf)
-            If sNombreInf <> sCadena2Lee Then
+            sMarcaFichero = New String(" "c, CInt(lTamanyo))
+            FileGet(1, sMarcaFichero)
+            If sMarcaFichero <> sMarca Then
                 objMsgBoxVoz.Show("El archivo " & sFile & " no ha sido creado con el Generador de Reports.", False, False, False, "", "")
                 FileClose(1)
                 Exit Sub
@@ -42,7 +42,7 @@ Module modImpExp
             FileGet(1, VersioRpt)
             If VersioRpt <> sVersionRPT Then
                 Dim Resul As Integer = objMsgBoxVoz.Show("La versión actual del Generador de Reports es:V.7.7.a. No coincide con la versión con que fue creado este fichero(" & VersioRpt & "). ¿Desea continuar?", False, True, False, "", "")
-                If Resul = 7 Then
+                If Resul = MsgBoxResult.No Then
                     FileClose(1)
                     Exit Sub
                 End If
@@ -66,10 +66,10 @@ Module modImpExp
                                         "¿Desea reemplazarlo o darle otro nombre al que trata de importar?" & vbCrLf & vbCrLf & _
                                          " (Aceptar=Reemplazar)   (No=Otro Nombre)   (Cancelar=No hacer nada).", False, True, True, "", "")
                 Select Case iBotonAccionado
-                    Case 6
+                    Case MsgBoxResult.Yes
                         REM Se borra justo antes del Insert, cuando ya se ha leido el .rep
                         bReemplazar = True
-                    Case 7
+                    Case MsgBoxResult.No
                         Dim sNombInf As String = ""
                         Do
                             sNombInf = InputBox("Nombre del informe", "Importar informe", Trim(TipInformes.sNombreReport))
@@ -87,7 +87,7 @@ Module modImpExp
                         REM IdInforme del clasificador le ponemos el nombre del Info
                         TipInfoClasi.IdInforme(0) = Replace(TipInfoClasi.IdInforme(0), Trim(TipInformes.sNombreReport), sNombInf)
                         TipInformes.sNombreReport = sNombInf
-                    Case 2
+                    Case MsgBoxResult.Cancel
                         Exit Sub
                 End Select
             Next
@@ -152,10 +152,7 @@ Module modImpExp
 
     REM Va a borrar un registro completo de la base de datos
     Public Sub Borrar(ByVal NombreInfo As String, ByVal bNoAvisa As Boolean)
-        Dim sTextMsg As String
         Dim bBorrado As Boolean
-
-        sTextMsg = "¿Desea borrar el informe " + NombreInfo + "?"
 
         bBorrado = objFunciones.Eliminar_Registro("informesNew", "sNombreReport", NombreInfo, "'", "", "")
 
@@ -167,7 +164,7 @@ Module modImpExp
 
     Public Sub Exportar(ByVal NomInfo As String, ByVal sNombreArchivo As String)
         Try
-            Dim sNomTabla As String = "gesReport"
+            Dim sMarca As String = "gesReport"
             Dim sCadSql As String
             sCadSql = "SELECT * FROM InformesNew WHERE sNombreReport='" & TextoSql(NomInfo) & "'"
             Dim dt As DataTable = objFunciones.LlenarDataTable(sCadSql, False, Nothing)
@@ -208,7 +205,6 @@ Module modImpExp
             REM
             REM FASE DEFINITIVA GRABACION EN EL FICHERO.
             REM
-            Dim sCadena As String = sNomTabla
             Dim sFileMod As String = Replace(sNombreArchivo, ".axs", ".rep")
 
             REM 1.-Agrega o modifica el fichero rep que sera el que se tratara en la importación.
@@ -223,9 +219,9 @@ Module modImpExp
             FileOpen(1, sNombreArchivo, OpenMode.Binary)
 
             Dim lTamanyo As Long
-            lTamanyo = Len(sCadena)
+            lTamanyo = Len(sMarca)
             FilePut(1, lTamanyo)
-            FilePut(1, sCadena)
+            FilePut(1, sMarca)
 
             REM Guardo la versión de "axs" para futuras transformaciones de codigo.
             lTamanyo = Len(sVersionRPT)
