@@ -208,12 +208,12 @@ Public Class frmClasificar
     Private Sub frmClasificar_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         ' Enter is swallowed. KeyPreview lets the form see keys first, so in query mode every
         ' other key is blocked here with a message.
-        If e.KeyChar = Convert.ToChar(13) Then
-            e.KeyChar = Convert.ToChar(0)
+        If e.KeyChar = ControlChars.Cr Then
+            e.KeyChar = ControlChars.NullChar
         Else
             If sModo = "CONSULTAS" Then
                 objMsgBoxVoz.Show("Esta en modo consulta. No se permiten modificaciones.", False, False, False, "", "")
-                e.KeyChar = Convert.ToChar(0)
+                e.KeyChar = ControlChars.NullChar
             End If
         End If
     End Sub
