@@ -14,7 +14,7 @@ Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.XtraEditors.Controls
 Imports Funciones
 Public Class frmAbrirInfor
-    Private clsControlscBuscar As clsBuscarGridSearchControl = New clsBuscarGridSearchControl
+    Private objBuscar As clsBuscarGridSearchControl = New clsBuscarGridSearchControl
     Public Sub New()
         InitializeComponent()
 
@@ -50,7 +50,7 @@ Public Class frmAbrirInfor
     End Sub
 
     Private Sub frmAbrirInfor_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        clsControlscBuscar.VincularControlBuscar(Me.GridControl, Me.BandedGridView1, Name, Me.scBuscar, False)
+        objBuscar.VincularControlBuscar(Me.GridControl, Me.BandedGridView1, Name, Me.scBuscar, False)
         objFunciones.InicializaForm(Me, "")
         scBuscar.Focus()
     End Sub

@@ -15,7 +15,7 @@ Public Class frmEliminarInformes
 
     Private Sub Eliminar()
 
-        Dim sSelectSQlRef As String
+        Dim sSqlBorrar As String
 
         ' Pregunta de confirmación
         Dim resultado As MsgBoxResult = objMsgBoxVoz.Show("¿Desea Eliminar los Informes Seleccionados?", False, True, False, "", "")
@@ -35,8 +35,8 @@ Public Class frmEliminarInformes
                 ' Quotes in the name are doubled so it stays inside the SQL string, e.g. Ventas'24
                 ' becomes 'Ventas''24'. Deletion matches on sNombreReport alone, so every row
                 ' sharing that name is removed.
-                sSelectSQlRef = "DELETE FROM informesNew WHERE sNombreReport='" & Replace(CStr(BandedGridView1.GetRowCellValue(i, "sNombreReport")), "'", "''") & "'"
-                objFunciones.ExecuteSql(sSelectSQlRef, False, Nothing)
+                sSqlBorrar = "DELETE FROM informesNew WHERE sNombreReport='" & Replace(CStr(BandedGridView1.GetRowCellValue(i, "sNombreReport")), "'", "''") & "'"
+                objFunciones.ExecuteSql(sSqlBorrar, False, Nothing)
             End If
         Next
 
@@ -49,19 +49,19 @@ Public Class frmEliminarInformes
     Private Sub CargaInfos()
 
         Dim sSelect As String
-        Dim tableOptionsGridView As New DiseñoGrid
+        Dim objDiseñoGrid As New DiseñoGrid
 
 
         sSelect = "SELECT sNombreReport,sDescripcion, sGrupo FROM informesNew ORDER BY sNombreReport ASC"
 
-        tableOptionsGridView.sDatosGridView = {
+        objDiseñoGrid.sDatosGridView = {
          {"Nombre", "sNombreReport", "300", "Texto"},
          {"Descripción", "sDescripcion", "350", "Texto"},
          {"Grupo", "sGrupo", "180", "Texto"}
          }
 
         ' Recargamos el grid
-        GridControl.DataSource = objDesignerGridBand.CrearColumnasGrid(GridControl, BandedGridView1, "Informes", tableOptionsGridView.sDatosGridView, "Informes y Listados", "InformesNew", sSelect, True, False, False, False, False, Nothing)
+        GridControl.DataSource = objDesignerGridBand.CrearColumnasGrid(GridControl, BandedGridView1, "Informes", objDiseñoGrid.sDatosGridView, "Informes y Listados", "InformesNew", sSelect, True, False, False, False, False, Nothing)
         ' Created again on every load, after the grid columns and data source are rebuilt.
         GridCheckGroup = New GridCheckMarksSelection(BandedGridView1)
 
