@@ -2,7 +2,6 @@ Imports System.IO
 Imports Funciones
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
-Imports DevExpress.XtraRichEdit.Mail
 Imports System.Data.SqlClient
 Imports System.Drawing.Printing
 Imports DevExpress.XtraEditors.Controls

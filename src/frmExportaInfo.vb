@@ -5,7 +5,6 @@ Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.Data
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraBars.Navigation
-Imports DevExpress.XtraEditors.TableLayout
 Imports DevExpress.Utils
 
 Public Class frmExportaInfo

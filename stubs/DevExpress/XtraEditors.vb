@@ -892,13 +892,3 @@ Namespace XtraEditors
     End Class
 
 End Namespace
-
-Namespace XtraEditors.TableLayout
-
-    ''' <summary>frmExportaInfo importa este espacio de nombres sin usarlo; solo tiene que existir.</summary>
-    Public NotInheritable Class EspacioImportado
-        Private Sub New()
-        End Sub
-    End Class
-
-End Namespace

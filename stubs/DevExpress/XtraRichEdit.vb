@@ -90,15 +90,3 @@ Namespace XtraRichEdit
     End Class
 
 End Namespace
-
-Namespace XtraRichEdit.Mail
-
-    ''' <summary>
-    ''' The module imports this namespace but uses nothing of it; this type only makes it exist.
-    ''' </summary>
-    Public NotInheritable Class RichEditMail
-        Private Sub New()
-        End Sub
-    End Class
-
-End Namespace
