@@ -79,27 +79,13 @@ Public Class frmInformesList
         Next row
         If DtDatos.Rows.Count = 0 Then objMsgBoxVoz.Show("Este informe no tiene campos de filtraje. Utilice el generador de informes para crearlos.", False, False, False, "", "")
         cboCampos.SelectedIndex = 0
-        cboCampos.SelectedIndex = 0
-
-        Dim sCampo1 As String
-        Dim SqlCampo1 As String
-        Dim SqlCampo2 As String
-        If SqlCampo2 = "0" Then SqlCampo2 = ""
-        If SqlCampo1 = "0" Then SqlCampo1 = ""
 
         CargaFiltros()
 
-        If sCampo1 <> "" Then
-            cboCampoOrdena.Enabled = False
-            cboCampoOrdena2.Enabled = False
-            cboCampoOrdena3.Enabled = False
-            cboAscDesc.Enabled = False
-        Else
-            cboCampoOrdena.Enabled = True
-            cboCampoOrdena2.Enabled = True
-            cboCampoOrdena3.Enabled = True
-            cboAscDesc.Enabled = True
-        End If
+        cboCampoOrdena.Enabled = True
+        cboCampoOrdena2.Enabled = True
+        cboCampoOrdena3.Enabled = True
+        cboAscDesc.Enabled = True
     End Sub
     Private Sub CargaFiltros()
 
@@ -144,14 +130,14 @@ Public Class frmInformesList
                 Me.lstSql.SelectedIndex = x
                 Me.lstFrase.SelectedIndex = x
 
-                FiltroSql = FiltroSql & Me.lstFrase.Text
-                Filtro = Filtro & Me.lstSql.Text
+                Filtro = Filtro & Me.lstFrase.Text
+                FiltroSql = FiltroSql & Me.lstSql.Text
 
             Next x
-            Filtro = Replace(Filtro, "'", "´")
+            FiltroSql = Replace(FiltroSql, "'", "´")
 
-            s = "strFiltro='" & Replace(Trim(FiltroSql), "'", "''") & "'"
-            s = s & ",strFiltroSql='" & Trim(Filtro) & "'"
+            s = "strFiltro='" & Replace(Trim(Filtro), "'", "''") & "'"
+            s = s & ",strFiltroSql='" & Trim(FiltroSql) & "'"
 
             SQL = "UPDATE InformesFiltros SET " & s & " WHERE idInfoCon=" & grdFiltrosView.GetFocusedRowCellValue("idInfoCon")
             objFunciones.ExecuteSql(SQL, False, Nothing)
@@ -200,11 +186,11 @@ Public Class frmInformesList
                 Me.lstSql.SelectedIndex = x
                 Me.lstFrase.SelectedIndex = x
 
-                Filtro = Filtro & Me.lstSql.Text
-                FiltroSql = FiltroSql & Me.lstFrase.Text
+                FiltroSql = FiltroSql & Me.lstSql.Text
+                Filtro = Filtro & Me.lstFrase.Text
 
             Next x
-            Filtro = Replace(Filtro, "'", "´")
+            FiltroSql = Replace(FiltroSql, "'", "´")
 
             Dim IDnewinf As Integer = objFunciones.ContadorPorMaximo("InformesFiltros", "idInfoCon")
             strElementos = "idInfoCon"
@@ -214,10 +200,10 @@ Public Class frmInformesList
             strValores = strValores & ",'" & Replace(Trim(sNombreInforme), "'", "''") & "'"
 
             strElementos = strElementos & ",strFiltro"
-            strValores = strValores & ",'" & Replace(Trim(FiltroSql), "'", "''") & "'"
+            strValores = strValores & ",'" & Replace(Trim(Filtro), "'", "''") & "'"
 
             strElementos = strElementos & ",strFiltroSql"
-            strValores = strValores & ",'" & Trim(Filtro) & "'"
+            strValores = strValores & ",'" & Trim(FiltroSql) & "'"
 
             SQL = "INSERT INTO InformesFiltros (" & strElementos & ") VALUES (" & strValores & ")"
             objFunciones.ExecuteSql(SQL, False, Nothing)
@@ -282,18 +268,14 @@ Public Class frmInformesList
             End If
         End If
 
-        Dim strWhereReport As String = strWhere
-
         With New frmVisorInfoNew
             .sGrupo = strGrupo
-            .sWhere = strWhereReport
+            .sWhere = strWhere
             .sOrden = strOrder
             .bFormato = False
             .sFiltro = strFrase
             .MuestraInformes(sNombreInforme)
         End With
-        strWhere = ""
-        strOrder = ""
     End Sub
     Private Sub AgregarFiltro()
 
@@ -315,13 +297,13 @@ Public Class frmInformesList
         End If
 
         sTipoCampo = cboTipoCampo.Text
-        If Strings.Left(Me.cboCampoReal.Text, 1) = LCase("b") Then
+        If Strings.Left(Me.cboCampoReal.Text, 1) = "b" Then
             sTipoCampo = "Boolean"
         End If
         Select Case sTipoCampo
             Case "Boolean", 11
                 lstFrase.Items.Add(sCondi & Me.cboCampos.Text & Me.cboOperadores.Text & Me.chkSiNo.Text)
-                lstSql.Items.Add(sCondiSql & Me.cboTablaCampo.Text & "." & Me.cboCampoReal.Text & "=" & CBool(Me.chkSiNo.Checked) * -1)
+                lstSql.Items.Add(sCondiSql & Me.cboTablaCampo.Text & "." & Me.cboCampoReal.Text & "=" & Me.chkSiNo.Checked * -1)
             Case "DateTime", 135, 7
                 If Me.cboOperadores.Text <> " entre " Then
                     lstFrase.Items.Add(sCondi & Me.cboCampos.Text & Me.cboOperadores.Text & Me.Fecha1.EditValue & " ")
@@ -561,7 +543,7 @@ Public Class frmInformesList
 
         Dim sTipoCampo As String
         sTipoCampo = cboTipoCampo.Text
-        If Strings.Left(Me.cboCampoReal.Text, 1) = LCase("b") Then
+        If Strings.Left(Me.cboCampoReal.Text, 1) = "b" Then
             sTipoCampo = "Boolean"
         End If
         Select Case sTipoCampo
@@ -722,22 +704,22 @@ Public Class frmInformesList
         Dim FiltroS As String
         Dim AgregaChar As String
         Dim AgregaFrase As String
-        Dim Frase As String
+        Dim Caracter As String
         Dim SqlGuardada As String
         Dim strBetween As String
         AgregaFrase = ""
         AgregaChar = ""
         For x = 1 To Len(Me.grdFiltrosView.GetFocusedRowCellValue("strFiltro"))
-            Frase = Mid$(Me.grdFiltrosView.GetFocusedRowCellValue("strFiltro"), x, 1)
-            If Frase <> " " Then
-                AgregaChar = AgregaChar & Frase
+            Caracter = Mid$(Me.grdFiltrosView.GetFocusedRowCellValue("strFiltro"), x, 1)
+            If Caracter <> " " Then
+                AgregaChar = AgregaChar & Caracter
             Else
                 If AgregaChar = "además" Or AgregaChar = "o_bién" Then
                     Me.lstFrase.Items.Add(AgregaFrase)
-                    AgregaFrase = AgregaChar & Frase
+                    AgregaFrase = AgregaChar & Caracter
                     AgregaChar = ""
                 Else
-                    AgregaFrase = AgregaFrase & AgregaChar & Frase
+                    AgregaFrase = AgregaFrase & AgregaChar & Caracter
                     AgregaChar = ""
                 End If
             End If
@@ -750,9 +732,9 @@ Public Class frmInformesList
         strBetween = ""
         SqlGuardada = Replace(Me.grdFiltrosView.GetFocusedRowCellValue("strFiltroSql"), "´", "'")
         For x = 1 To Len(SqlGuardada)
-            Frase = Mid$(SqlGuardada, x, 1)
-            If Frase <> " " Then
-                AgregaChar = AgregaChar & Frase
+            Caracter = Mid$(SqlGuardada, x, 1)
+            If Caracter <> " " Then
+                AgregaChar = AgregaChar & Caracter
             Else
 
                 If strBetween <> "" And AgregaChar = "AND" Then
@@ -762,11 +744,11 @@ Public Class frmInformesList
 
                 If AgregaChar = "AND" Or AgregaChar = "OR" Then
                     Me.lstSql.Items.Add(FiltroS)
-                    FiltroS = AgregaChar & Frase
+                    FiltroS = AgregaChar & Caracter
                     AgregaChar = ""
                 Else
                     If AgregaChar = "BETWEEN" Then strBetween = AgregaChar
-                    FiltroS = FiltroS & AgregaChar & Frase
+                    FiltroS = FiltroS & AgregaChar & Caracter
                     AgregaChar = ""
                 End If
             End If
