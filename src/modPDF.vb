@@ -44,10 +44,10 @@ Module modPDF
             End If
             oPdfDoc.NewPage()
 
-            Dim rotateRatio As Single = oPdfDoc.PageSize.Width / oTamanyo.Width
-            Dim rotateRatioX As Single = oPdfDoc.PageSize.Height / oTamanyo.Height
+            Dim ratioX As Single = oPdfDoc.PageSize.Width / oTamanyo.Width
+            Dim ratioY As Single = oPdfDoc.PageSize.Height / oTamanyo.Height
 
-            Dim ratio As Single = Math.Min(rotateRatio, rotateRatioX)
+            Dim ratio As Single = Math.Min(ratioX, ratioY)
 
             Dim translateX As Single = (oPdfDoc.PageSize.Width - (oTamanyo.Width * ratio)) / 2
             Dim translateY As Single = (oPdfDoc.PageSize.Height - (oTamanyo.Height * ratio)) / 2
