@@ -31,7 +31,7 @@ Public Class PruebasCorreo
     End Function
 
     <Fact>
-    Public Sub Trabajo6_EnviaElPresupuestoConAdjuntos()
+    Public Sub EnviaElPresupuestoConAdjuntos()
         For Each sFichero In Directory.GetFiles(Entorno.sCorreo)
             File.Delete(sFichero)
         Next

@@ -24,7 +24,7 @@ Public Class PruebasFormatos
     End Function
 
     <Fact>
-    Public Sub Trabajo3_VistaPreviaCambiaDeFormatoEImprime()
+    Public Sub VistaPreviaCambiaDeFormatoEImprime()
         Assert.False(CBool(Valor("SELECT bolImpresa FROM FacClientes WHERE strNumFactura='F-0002'")))
         Dim nTrabajos As Integer = Trabajos().Count
         Dim sPrimero As String = Nothing, sCambiado As String = Nothing
@@ -52,7 +52,7 @@ Public Class PruebasFormatos
     End Sub
 
     <Fact>
-    Public Sub Trabajo3_ImpresionDirectaSinMarcaYDosCopiasMarcada()
+    Public Sub ImpresionDirectaSinMarcaYDosCopiasMarcada()
         Dim sImpreso As String = ImprimirDirecto("Factura B", "WHERE FacClientes.strNumFactura='F-0001'")
         Assert.Contains("FACTURA B", sImpreso)
         Assert.Contains("F-0001", sImpreso)
@@ -143,7 +143,7 @@ Public Class PruebasFormatos
     End Sub
 
     <Fact>
-    Public Sub Trabajo4_SubinformeFiltroFirmaYCeros()
+    Public Sub SubinformeFiltroFirmaYCeros()
         Dim sFirmado As String = Nothing
         Dim nTrabajos As Integer = Trabajos().Count
         Dim sDocumento As String = Listado("Hojas de ruta", "WHERE HojasRuta.strNumHojaRuta='HR-1'", "Hoja igual a HR-1",
@@ -192,7 +192,7 @@ Public Class PruebasFormatos
     End Sub
 
     <Fact>
-    Public Sub Trabajo5_InformeParaCodigoCompartidoOAparteParaPdf()
+    Public Sub InformeParaCodigoCompartidoOAparteParaPdf()
         Dim rptCompartido = objInformes.DameRpt("Factura B", FACTURAS, "WHERE FacClientes.strNumFactura='F-0003'")
         Assert.Same(modInformes.report, rptCompartido)
         Dim rptPdf = objInformes.DameRpt("Factura A", FACTURAS, "WHERE FacClientes.strNumFactura='F-0002'", True)

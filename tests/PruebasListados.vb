@@ -69,7 +69,7 @@ Public Class PruebasListados
     End Function
 
     <Fact>
-    Public Sub Trabajo1_FiltraOrdenaYMuestraElInforme()
+    Public Sub FiltraOrdenaYMuestraElInforme()
         Dim frm As frmInformesList = AbrirListado()
         Pulsar(frm, "btnNuevoFiltro_ElementClick")
         Condicion(frm, "Población", " igual a ", "Valencia")
@@ -226,7 +226,7 @@ Public Class PruebasListados
     End Sub
 
     <Fact>
-    Public Sub Trabajo2_FiltroGuardadoSeCargaSeReescribeYSeBorra()
+    Public Sub FiltroGuardadoSeCargaSeReescribeYSeBorra()
         Dim frm As frmInformesList = AbrirListado()
         Pulsar(frm, "btnNuevoFiltro_ElementClick")
         Condicion(frm, "Población", " igual a ", "Madrid")

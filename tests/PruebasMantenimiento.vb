@@ -38,7 +38,7 @@ Public Class PruebasMantenimiento
     End Function
 
     <Fact>
-    Public Sub Trabajo7_AbrirAgrupaBuscaEditaYDevuelveElNombre()
+    Public Sub AbrirAgrupaBuscaEditaYDevuelveElNombre()
         Dim frm As frmAbrirInfor = Mostrar(New frmAbrirInfor)
         Dim v = frm.BandedGridView1
         Assert.Equal(CInt(Valor("SELECT COUNT(*) FROM InformesNew")), v.RowCount)
@@ -58,7 +58,7 @@ Public Class PruebasMantenimiento
     End Sub
 
     <Fact>
-    Public Sub Trabajo8_ClasificacionNuevoEditarBorrarYConsultaSinTeclear()
+    Public Sub ClasificacionNuevoEditarBorrarYConsultaSinTeclear()
         Dim frm As New frmClasificar
         frm.sNombreInforme = "Listado proveedores"
         frm.LlenaCampos(CStr(Valor("SELECT sSql FROM InformesNew WHERE sNombreReport='Listado proveedores'")))
@@ -134,7 +134,7 @@ Public Class PruebasMantenimiento
     End Sub
 
     <Fact>
-    Public Sub Trabajo9_EliminaSoloLosMarcadosTrasConfirmar()
+    Public Sub EliminaSoloLosMarcadosTrasConfirmar()
         Dim frm As frmEliminarInformes = Mostrar(New frmEliminarInformes)
         Dim v = frm.BandedGridView1
         v.SetRowCellValue(Fila(v, "sNombreReport", "Borrar uno"), "bolSelected", True)
@@ -153,7 +153,7 @@ Public Class PruebasMantenimiento
     End Sub
 
     <Fact>
-    Public Sub Trabajo10_ExportaCadaMarcadoEnAxsYRep()
+    Public Sub ExportaCadaMarcadoEnAxsYRep()
         Dim sCarpeta As String = CarpetaNueva("exportados")
         Dim frm As frmExportaInfo = Mostrar(New frmExportaInfo)
         Dim v = frm.BandedGridView1
@@ -171,7 +171,7 @@ Public Class PruebasMantenimiento
     End Sub
 
     <Fact>
-    Public Sub Trabajo11_ImportaLosMarcadosDeLaCarpetaElegida()
+    Public Sub ImportaLosMarcadosDeLaCarpetaElegida()
         Dim sCarpeta As String = CarpetaNueva("importar")
         Dim lstAntes As List(Of String) = Guardado("Importable")
         For Each sInforme In {"Importable", "Listado proveedores"}
