@@ -40,7 +40,6 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             ' Users flagged bNoVerPrecios only get layouts marked bNoVerPrecios=0. A hidden layout
             ' behaves the same as a missing one.
@@ -56,14 +55,11 @@ Partial Public Class frmVisorInfoNew
                 ' StreamWriter overwrites the file, so with several matching rows only the last row's
                 ' layout, query and colours remain.
                 Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                    sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
                     ' Layouts are stored with ´ in place of the apostrophe, so the apostrophe is
                     ' restored before the file is written.
-                    sTmp = Replace(sSql1, "´", "'")
-                    MyWriter.WriteLine(sTmp)
+                    MyWriter.WriteLine(Replace(objFunciones.QuitarNulo(dr.Item("sTodoEntero")), "´", "'"))
                 End Using
 
-                sSql1 = ""
                 If sOrden = "" Then
                     ' sWhere goes between the stored SELECT and GROUP BY exactly as given, so it must
                     ' carry its own WHERE keyword or be empty. For example, "SELECT ... FROM X" +
@@ -117,7 +113,6 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             sSQL = "SELECT * FROM InformesNew WHERE sNombreReport='" & Replace(sNombreInfo, "'", "''") & "' "
         Else
@@ -129,12 +124,9 @@ Partial Public Class frmVisorInfoNew
         Try
             For Each dr As DataRow In dt.Rows
                 Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                    sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                    sTmp = Replace(sSql1, "´", "'")
-                    MyWriter.WriteLine(sTmp)
+                    MyWriter.WriteLine(Replace(objFunciones.QuitarNulo(dr.Item("sTodoEntero")), "´", "'"))
                 End Using
 
-                sSql1 = ""
                 If sOrden = "" Then
                     sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
                 Else
@@ -166,12 +158,9 @@ Partial Public Class frmVisorInfoNew
                 If dt.Rows.Count > 0 Then
                     Dim dr As DataRow = dt.Rows(0)
                     Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                        sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                        sTmp = Replace(sSql1, "´", "'")
-                        MyWriter.WriteLine(sTmp)
+                        MyWriter.WriteLine(Replace(objFunciones.QuitarNulo(dr.Item("sTodoEntero")), "´", "'"))
                     End Using
 
-                    sSql1 = ""
                     If sOrden = "" Then
                         sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
                     Else
@@ -233,7 +222,6 @@ Partial Public Class frmVisorInfoNew
         End If
         Dim sSQL As String
         Dim dt As DataTable
-        Dim sSql1, sTmp As String
         If objConfiguracion.struConfiUsuarios.bNoVerPrecios = False Then
             sSQL = "SELECT * FROM InformesNew WHERE sNombreReport='" & Replace(sNombreInfo, "'", "''") & "' "
         Else
@@ -245,12 +233,9 @@ Partial Public Class frmVisorInfoNew
         Try
             For Each dr As DataRow In dt.Rows
                 Using MyWriter As System.IO.StreamWriter = New System.IO.StreamWriter("c:\Temp\tmpReport.repx")
-                    sSql1 = objFunciones.QuitarNulo(dr.Item("sTodoEntero"))
-                    sTmp = Replace(sSql1, "´", "'")
-                    MyWriter.WriteLine(sTmp)
+                    MyWriter.WriteLine(Replace(objFunciones.QuitarNulo(dr.Item("sTodoEntero")), "´", "'"))
                 End Using
 
-                sSql1 = ""
                 If sOrden = "" Then
                     sSQL = dr.Item("sSql").ToString & " " & sWhere & " " & dr.Item("sGroupBy").ToString & " " & dr.Item("sOrderBy").ToString
                 Else
