@@ -486,11 +486,11 @@ Public Class frmEnviarEmail
         If attachmentDlg.ShowDialog() <> DialogResult.OK Then Return
 
         Dim arFicheros() As String = attachmentDlg.FileNames
-        Dim UBoundAttach As Integer = arFicheros.Length
-        Dim nFicherosAdjuntos As Integer = 0
+        Dim nFicheros As Integer = arFicheros.Length
+        Dim nFichero As Integer = 0
 
-        For nFicherosAdjuntos = 0 To UBoundAttach - 1
-            objEnviarEmails.AdjuntarArchivo(arFicheros(nFicherosAdjuntos))
+        For nFichero = 0 To nFicheros - 1
+            objEnviarEmails.AdjuntarArchivo(arFicheros(nFichero))
         Next
 
     End Sub
